@@ -1,0 +1,47 @@
+Module IniFiles
+
+    Private Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+    Private Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
+    Private mIniFile As String
+
+    ''' <summary>
+    ''' Stores the path before testing it. Later reads use the last path passed here, even if that
+    ''' file was absent.
+    ''' </summary>
+    Public Function TestIniFile(ByRef FilePath As String) As Boolean
+        mIniFile = FilePath
+        TestIniFile = (Len(Dir(FilePath, vbNormal)) > 0)
+    End Function
+
+    Public Function ReadIniFile(ByVal strSection As String, ByVal strKey As String) As String
+        Dim strTemp, strDefault As String
+        Dim strRead As Integer
+
+        ' Values longer than the 255-character buffer come back truncated.
+        strTemp = Space$(255)
+        strDefault = ""
+        strRead = GetPrivateProfileString(strSection, strKey, _
+          strDefault, strTemp, 255, mIniFile)
+        ' A return of zero means the key is missing or empty. Both give "".
+        If strRead > 0 Then
+            ' Cuts at the first null, then RTrim removes the padding and any trailing spaces in
+            ' the value itself.
+            ReadIniFile = RTrim(StripTerminator(strTemp))
+        Else
+            ReadIniFile = ""
+        End If
+        strTemp = ""
+    End Function
+
+    Private Function StripTerminator(ByVal strString As String) As String
+        Dim intZeroPos As Short
+
+        intZeroPos = InStr(strString, vbNullChar)
+        If intZeroPos > 0 Then
+            StripTerminator = Left(strString, intZeroPos - 1)
+        Else
+            StripTerminator = strString
+        End If
+    End Function
+
+End Module
