@@ -179,7 +179,7 @@ Done:
 
         If Not the_crsr Is Nothing Then
             ' Frees the COM cursor at once instead of waiting for garbage collection.
-            System.Runtime.InteropServices.Marshal.FinalReleaseComObject(the_crsr)
+            If System.Runtime.InteropServices.Marshal.IsComObject(the_crsr) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(the_crsr)
         End If
         the_fwsp = Nothing
         the_tbl = Nothing

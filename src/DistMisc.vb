@@ -429,7 +429,7 @@ End Class
         End Get
     End Property
 
-    Public WriteOnly Property StepForm() As Object Implements IEWzStep.StepForm
+    Public WriteOnly Property StepForm() As Object
         Set(ByVal value As Object)
             m_frmNew = CType(value, frmWizSteps)
         End Set
@@ -511,7 +511,7 @@ End Class
         End Get
     End Property
 
-    Public WriteOnly Property StepForm() As Object Implements IEWzStep.StepForm
+    Public WriteOnly Property StepForm() As Object
         Set(ByVal value As Object)
             m_frmNew = CType(value, frmWizSteps)
         End Set
@@ -595,7 +595,7 @@ End Class
         End Get
     End Property
 
-    Public WriteOnly Property StepForm() As Object Implements IEWzStep.StepForm
+    Public WriteOnly Property StepForm() As Object
         Set(ByVal value As Object)
             m_frmNew = CType(value, frmWizSteps)
         End Set

@@ -91,7 +91,7 @@ Imports esriDistGenDW
         End Get
     End Property
 
-    Public WriteOnly Property StepForm() As Object Implements IEWzStep.StepForm
+    Public WriteOnly Property StepForm() As Object
         Set(ByVal value As Object)
             m_frmNew = CType(value, frmWizSteps)
         End Set

@@ -312,7 +312,7 @@ bypass_errhandler:
         ' The cursor is released on both the success and the error path, so the database table is
         ' not left held.
         If Not pCursor Is Nothing Then
-            System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+            If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
         End If
 
         pTable = Nothing

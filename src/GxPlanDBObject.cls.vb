@@ -311,8 +311,7 @@ Public Class GxPlanDBObject
         Dim pApp As IApplication
         Dim pGxApp As IGxApplication
         ' Cache catalog so that we can call and let the outside world know what's going on.
-        pAppRefType = System.Type.GetTypeFromProgID("esriFramework.AppRef")
-        pAppRef = Activator.CreateInstance(pAppRefType)
+        pAppRef = CreateObject("esriFramework.AppRef")
         pApp = pAppRef
         pGxApp = pApp
         If m_pCatalog Is Nothing Then
@@ -478,7 +477,7 @@ Public Class GxPlanDBObject
             LoadChildren = pGxArray
 
             If Not pCursor Is Nothing Then
-                System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+                If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
             End If
 
             pFeatureWS = Nothing

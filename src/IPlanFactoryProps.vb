@@ -1,9 +1,4 @@
 Imports System.Collections
-Imports esriDistGenDW.IColorProperties
-Imports esriDistWZF.IPlanWizardProps
-Imports esriDistGenDx.IDxCustomVariable
-Imports esriDistGenPlan.IPlanProperties
-Imports esriDistGenDBM.IXdbMigrationProperties
 Imports System.Xml
 ''' <summary>
 ''' Only the contract is declared here; the ArrayList properties are untyped, so implementers and

@@ -1,6 +1,25 @@
 Module IniFiles
 
-    Private Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+    ' Reads lpKeyName from [lpApplicationName] of the ini file into lpReturnedString (null-terminated).
+    Private Function GetPrivateProfileString(ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByRef lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+        Dim sValue As String = lpDefault
+        Dim sSection As String = ""
+        If System.IO.File.Exists(lpFileName) Then
+            For Each sLine As String In System.IO.File.ReadAllLines(lpFileName)
+                sLine = sLine.Trim()
+                If sLine.StartsWith("[") AndAlso sLine.EndsWith("]") Then
+                    sSection = sLine.Substring(1, sLine.Length - 2).Trim()
+                ElseIf sLine.Contains("=") AndAlso String.Equals(sSection, lpApplicationName, StringComparison.OrdinalIgnoreCase) _
+                    AndAlso String.Equals(sLine.Substring(0, sLine.IndexOf("=")).Trim(), lpKeyName, StringComparison.OrdinalIgnoreCase) Then
+                    sValue = sLine.Substring(sLine.IndexOf("=") + 1).Trim()
+                    Exit For
+                End If
+            Next
+        End If
+        If sValue.Length > nSize - 1 Then sValue = sValue.Substring(0, nSize - 1)
+        lpReturnedString = sValue & vbNullChar & Space(nSize - sValue.Length - 1)
+        Return sValue.Length
+    End Function
     Private Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
     Private mIniFile As String
 

@@ -365,7 +365,7 @@ Module MakePlanGeography
             If Not (pFeatCur Is Nothing) Then
                 ' Releasing the COM cursor completes the buffered inserts and frees the class for
                 ' the schema change above.
-                System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatCur)
+                If System.Runtime.InteropServices.Marshal.IsComObject(pFeatCur) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatCur)
             End If
             pAdmin = Nothing
             pWorkspace = Nothing

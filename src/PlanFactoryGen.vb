@@ -519,11 +519,11 @@ Public Class PlanFactoryGen
         Loop
 
         If Not pInsertCur Is Nothing Then
-            System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pInsertCur)
+            If System.Runtime.InteropServices.Marshal.IsComObject(pInsertCur) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pInsertCur)
         End If
 
         If Not pSGCur Is Nothing Then
-            System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pSGCur)
+            If System.Runtime.InteropServices.Marshal.IsComObject(pSGCur) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pSGCur)
         End If
         pPlanTable = Nothing
         pSGTbl = Nothing
@@ -847,15 +847,15 @@ Public Class PlanFactoryGen
         pRowBuf.Value(pRowBuf.Fields.FindField("PLAN_NAME")) = m_pPlanProperties.PlanName
 
         ' SG_NAME_ID is always stored. SA_NAME_ID is 0 unless the census geography type is 1,
-        ' which also picks the DX_VAR_SA_ or DX_VAR_SG_ table name.
+        ' which also picks the DX_VARS_SA_ or DX_VARS_SG_ table name.
         pRowBuf.Value(pRowBuf.Fields.FindField("SG_NAME_ID")) = m_pPlanProperties.CensusGeogID
 
         If m_pPlanProperties.CensusGeogType = 1 Then
             pRowBuf.Value(pRowBuf.Fields.FindField("SA_NAME_ID")) = m_pPlanProperties.CensusAttrID
-            pRowBuf.Value(pRowBuf.Fields.FindField("DX_VAR_TAB")) = "DX_VAR_SA_" & m_pPlanProperties.CensusAttrID
+            pRowBuf.Value(pRowBuf.Fields.FindField("DX_VAR_TAB")) = "DX_VARS_SA_" & m_pPlanProperties.CensusAttrID
         Else
             pRowBuf.Value(pRowBuf.Fields.FindField("SA_NAME_ID")) = 0
-            pRowBuf.Value(pRowBuf.Fields.FindField("DX_VAR_TAB")) = "DX_VAR_SG_" & m_pPlanProperties.CensusGeogID
+            pRowBuf.Value(pRowBuf.Fields.FindField("DX_VAR_TAB")) = "DX_VARS_SG_" & m_pPlanProperties.CensusGeogID
         End If
 
         ' The creation date is stored as text in month/day/year order.
@@ -873,7 +873,7 @@ RegisterExit:
         ' Runs on both the success and the error path, so the insert cursor is always
         ' released.
         If Not pInsertCur Is Nothing Then
-            System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pInsertCur)
+            If System.Runtime.InteropServices.Marshal.IsComObject(pInsertCur) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pInsertCur)
         End If
 
         pPlanDataTable = Nothing

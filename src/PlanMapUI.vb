@@ -48,8 +48,7 @@ Imports ESRI.ArcGIS.Geoprocessor
         Set(ByVal value As IApplication)
             ' The application comes from the esriFramework.AppRef ProgID rather than the assigned
             ' value, so this works only inside a running host application.
-            Dim pType As Type = Type.GetTypeFromProgID("esriFramework.AppRef")
-            Dim pObj As Object = Activator.CreateInstance(pType)
+            Dim pObj As Object = CreateObject("esriFramework.AppRef")
             m_pApp = pObj
 
             m_pMxDoc = m_pApp.Document
@@ -216,7 +215,7 @@ Imports ESRI.ArcGIS.Geoprocessor
             End If
         End If
 
-        If Not pOrigPlanFCCursor Is Nothing Then Marshal.FinalReleaseComObject(pOrigPlanFCCursor)
+        If Not pOrigPlanFCCursor Is Nothing AndAlso Marshal.IsComObject(pOrigPlanFCCursor) Then Marshal.FinalReleaseComObject(pOrigPlanFCCursor)
         ' Cleared so the next call starts from an empty list and rebuilds it.
         m_colUniqueIDs = Nothing
         pFLPlan = Nothing
@@ -287,7 +286,7 @@ Imports ESRI.ArcGIS.Geoprocessor
             pTopoOp = New Polygon
         End If
         pPolygon = pTopoOp
-        If Not pFeurCur Is Nothing Then Marshal.FinalReleaseComObject(pFeurCur)
+        If Not pFeurCur Is Nothing AndAlso Marshal.IsComObject(pFeurCur) Then Marshal.FinalReleaseComObject(pFeurCur)
         pPolygonCollection = Nothing
         pLayerGeoDataset = Nothing
         pFeaturelayer = Nothing
@@ -337,7 +336,7 @@ Imports ESRI.ArcGIS.Geoprocessor
             m_colUniqueIDs.Add(0)
         End If
 
-        If Not pCur Is Nothing Then Marshal.FinalReleaseComObject(pCur)
+        If Not pCur Is Nothing AndAlso Marshal.IsComObject(pCur) Then Marshal.FinalReleaseComObject(pCur)
         pField = Nothing
         pFields = Nothing
         pCur = Nothing
@@ -400,7 +399,7 @@ Imports ESRI.ArcGIS.Geoprocessor
             pField = Nothing
             pFieldEdit = Nothing
             pGeo = Nothing
-            If Not pfCursor Is Nothing Then Marshal.FinalReleaseComObject(pfCursor)
+            If Not pfCursor Is Nothing AndAlso Marshal.IsComObject(pfCursor) Then Marshal.FinalReleaseComObject(pfCursor)
 
         Catch ex As Exception
             MsgBox("assignDistFeature " & Err.Number & " " & Err.Description, MsgBoxStyle.Exclamation, "Error ")
@@ -435,7 +434,7 @@ Imports ESRI.ArcGIS.Geoprocessor
             pFeat = pFCur.NextFeature
             pCopyFeat = pOrigDistricts.NextFeature
         End While
-        If Not pFCur Is Nothing Then Marshal.FinalReleaseComObject(pFCur)
+        If Not pFCur Is Nothing AndAlso Marshal.IsComObject(pFCur) Then Marshal.FinalReleaseComObject(pFCur)
     End Sub
 #End Region
 

@@ -255,7 +255,7 @@ ErrorHandler:
                     status = "OFF"
                     dbType = "PER"
                     definition = FldName & "/SUM(" & sUnivFld & ")*100"
-                    SQLPart = "SUM([" & sDataTable & "].[" & FldName & "])/SUM([" & sDataTable & "].[TOTAL])*100"
+                    SQLPart = "SUM([" & sDataTable & "].[" & FldName & "])/SUM([" & sDataTable & "].[" & sUnivFld & "])*100"
                     ' The name is suffixed only after DEFINITION and SQLPART are built, so those
                     ' still refer to the raw field name.
                     FldName = FldName & "_P"
@@ -296,8 +296,8 @@ CleanUp:
         pn = Nothing
         docXML = Nothing
         al = Nothing
-        If pVarCur IsNot Nothing Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pVarCur)
-        If pCursor IsNot Nothing Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+        If pVarCur IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(pVarCur) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pVarCur)
+        If pCursor IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(pCursor) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
         pVarCur = Nothing
         pCursor = Nothing
         pFeature = Nothing
@@ -555,8 +555,8 @@ ErrorHandler:
         GetNewIDNumer = nNextID
 
         'Clean up
-        If pCursor IsNot Nothing Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
-        If pCursorIns IsNot Nothing Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursorIns)
+        If pCursor IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(pCursor) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+        If pCursorIns IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(pCursorIns) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursorIns)
 
 
         pTable = Nothing
@@ -604,7 +604,7 @@ ErrorHandler:
         RecordWithNameExists = bExists
 
         'Clean Up
-        If pCursor IsNot Nothing Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+        If pCursor IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(pCursor) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
         pTable = Nothing
         pCursor = Nothing
         pRow = Nothing
@@ -929,7 +929,7 @@ ErrorHandler:
 
 
         'CleanUp
-        If pCursor IsNot Nothing Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+        If pCursor IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(pCursor) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
         pCursor = Nothing
         pRow = Nothing
         pDict = Nothing
@@ -1056,8 +1056,7 @@ ErrorHandler:
         ' An AppRef only resolves inside a running ArcGIS application. Because pApp is ByRef, the
         ' application found here is also handed back to the caller.
         If pApp Is Nothing Then
-            Dim AppRefType As Type = Type.GetTypeFromProgID("esriFramework.AppRef")
-            Dim AppRefObj As Object = Activator.CreateInstance(AppRefType)
+            Dim AppRefObj As Object = CreateObject("esriFramework.AppRef")
             pApp = AppRefObj
         End If
 

@@ -406,7 +406,7 @@ eh:
                     ' This releases the cursor's COM object now instead of at garbage collection.
                     ' The variable is set to Nothing next, so CleanExit does not release it a
                     ' second time.
-                    System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
                 End If
 
                 pCursor = Nothing
@@ -416,7 +416,7 @@ eh:
                 pTable = Nothing
                 pQueryFilter = Nothing
                 If pCursor IsNot Nothing Then
-                    System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
                 End If
 
                 pCursor = Nothing
@@ -468,7 +468,7 @@ eh:
                     pTable = Nothing
                     pQueryFilter = Nothing
                     If pCursor IsNot Nothing Then
-                        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
                     End If
 
                     pCursor = Nothing
@@ -478,7 +478,7 @@ eh:
                     pTable = Nothing
                     pQueryFilter = Nothing
                     If pCursor IsNot Nothing Then
-                        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
                     End If
 
                     pCursor = Nothing
@@ -664,7 +664,7 @@ eh:
             End If
             pTable = Nothing
             If pCursor IsNot Nothing Then
-                System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+                If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
             End If
 
             pCursor = Nothing
@@ -679,7 +679,7 @@ eh:
 CleanExit:
         pTable = Nothing
         If pCursor IsNot Nothing Then
-            System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+            If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
         End If
 
         pCursor = Nothing

@@ -226,7 +226,7 @@ NormalExit:
 		' The cursor is released on both the normal and the error path, so the geodatabase
 		' resources it holds are freed without waiting for garbage collection.
 		If Not pCursor Is Nothing Then
-			System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+			If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
 		End If
 		pQF = Nothing
 		pCursor = Nothing
@@ -310,7 +310,7 @@ ErrorHandler:
 
 NormalExit:
         If Not pCursor Is Nothing Then
-            System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+            If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
         End If
         pTable = Nothing
         pRow = Nothing
@@ -398,7 +398,7 @@ ErrorHandler:
 		MsgBox("Error in cbxSG_click. " + "Error number: " + CStr(Err.Number) + " Description: " + Err.Description, MsgBoxStyle.Information, "Click Event")
 NormalExit: 
 		If Not pCursor Is Nothing Then
-			System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+			If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
 		End If
 		pQF = Nothing
 		pCursor = Nothing
@@ -459,7 +459,7 @@ ErrorHandler:
         MsgBox("Error in chxSingleDataSource_Click. " + "Error number: " + CStr(Err.Number) + " Description: " + Err.Description, MsgBoxStyle.Information, "Click Event")
 NormalExit:
         If Not pCursor Is Nothing Then
-            System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+            If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
         End If
 
         pCursor = Nothing
@@ -546,7 +546,7 @@ NormalExit:
         pName = Nothing
         pGxObject = Nothing
         If Not pCursor Is Nothing Then
-            System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+            If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
         End If
         pCursor = Nothing
         pRow = Nothing
@@ -833,7 +833,7 @@ NormalExit:
 			Loop 
 		End If
 		If Not pCursor Is Nothing Then
-			System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+			If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
 		End If
 		pCursor = Nothing
 		pRow = Nothing
@@ -856,7 +856,7 @@ NormalExit:
 			cbxSA.SelectedIndex = 0
 		End If
 		If Not pCursor Is Nothing Then
-			System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+			If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
 		End If
 		pCursor = Nothing
 		pRow = Nothing

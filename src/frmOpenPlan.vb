@@ -129,7 +129,7 @@ ErrHandler:
         MsgBox("Error in cmdOK_Click. Error number: " & Err.Number & " Description: " & Err.Description, MsgBoxStyle.Information, "Click Event")
 CleanUp:
         ' The COM cursor is released now instead of waiting for garbage collection.
-        If Not (pCursor Is Nothing) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+        If Not (pCursor Is Nothing) AndAlso Runtime.InteropServices.Marshal.IsComObject(pCursor) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
         pQF = Nothing
         pCursor = Nothing
         pRow = Nothing
@@ -137,6 +137,37 @@ CleanUp:
         ' The form is hidden even after an error, so the caller sees CancelForm False; the
         ' validation exits above return early and leave the dialog open for correction.
         Me.Visible = False
+    End Sub
+
+    Private Sub cmdBrowsePWS_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        Dim pDialog As IGxDialog
+        Dim pEnum As IEnumGxObject = Nothing
+        Dim pObj As IGxObject
+        Dim pName As IName
+
+        pDialog = New GxDialog
+        pDialog.ObjectFilter = New GxPlanDBFilter
+        pDialog.Title = "Browse Plan Workspace"
+        If Not pDialog.DoModalOpen(Me.Handle.ToInt32, pEnum) Then Exit Sub
+        pEnum.Reset()
+        pObj = pEnum.Next
+        pName = pObj.InternalObjectName
+        If Not TypeOf pName Is IWorkspaceName Then
+            MsgBox("Error opening plan workspace.")
+            Exit Sub
+        End If
+        m_pWorkspace = pName.Open
+        m_pFWS = m_pWorkspace
+        If Len(m_pWorkspace.PathName) > 0 Then
+            txtPlanWorkspace.Text = m_pWorkspace.PathName
+        ElseIf TypeOf pObj Is GxPlanDBObject Then
+            txtPlanWorkspace.Text = CType(pObj, GxPlanDBObject).CurrentPath
+        End If
+        If Not m_bFoundOnLoad And Not m_pDxExtension Is Nothing Then
+            m_pDxExtension.Workspace = m_pWorkspace
+            m_pDxExtension.PGDBFile = txtPlanWorkspace.Text
+        End If
+        PopulatePlanNames()
     End Sub
 
     Private Sub frmOpenPlan_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
@@ -230,7 +261,7 @@ CleanUp:
                 MsgBox("There are no more plans to be opened in the current plan workspace. Please select a different plan workspace.", MsgBoxStyle.Information, "Open Plan")
             End If
         End If
-        If Not (pCursor Is Nothing) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+        If Not (pCursor Is Nothing) AndAlso Runtime.InteropServices.Marshal.IsComObject(pCursor) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
         pCursor = Nothing
         pRow = Nothing
         pPlanProp = Nothing

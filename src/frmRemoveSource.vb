@@ -188,7 +188,7 @@ ErrHandler:
         MsgBox("Error in cmdOK_Click. Error number: " & Err.Number & " Description: " & Err.Description, MsgBoxStyle.Information, "Click Event")
 ExitSub:
         ' Releases the COM cursor right away rather than waiting for garbage collection.
-        If pCursor IsNot Nothing Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+        If pCursor IsNot Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
         pQueryFilter = Nothing
         pCursor = Nothing
         pRow = Nothing
@@ -339,7 +339,7 @@ ExitSub:
 ErrHandler:
         MsgBox("Error in PopulateSourceDataName. Error number: " & Err.Number & ". Description: " & Err.Description, MsgBoxStyle.Information, "Populate Source Data Name")
 ExitSub:
-        If pCursor IsNot Nothing Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+        If pCursor IsNot Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
         pCursor = Nothing
         pRow = Nothing
         oDict = Nothing

@@ -195,6 +195,45 @@ Friend Class frmSourceAttribute
         End If
     End Sub
 
+    ''' <summary>
+    ''' Copies the source attribute table into the plan workspace under the name typed, indexes its
+    ''' key, builds its variables table and records it in DX_SA.
+    ''' </summary>
+    Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
+        Dim pFWS As IFeatureWorkspace = m_pWorkspace
+        Dim sSAName As String = Trim(txtSATableName.Text)
+        Dim eInType As convDataType = convDataType.convDataTypePersonalGDB
+        Dim pXML As XmlDocument
+
+        If sSAName = "" Then
+            MsgBox("Please enter a source attribute table name.", MsgBoxStyle.Information, "Add Source Attribute")
+            Exit Sub
+        End If
+        If m_pSourceTable Is Nothing Or cbxSAKeyFld.Text = "" Then
+            MsgBox("Please select the source attribute data and its key field.", MsgBoxStyle.Information, "Add Source Attribute")
+            Exit Sub
+        End If
+        Select Case cbxSAType.Text
+            Case "dBASE Table"
+                eInType = convDataType.convDataTypeDbase
+            Case "Geodatabase Table"
+                eInType = convDataType.convDataTypeGDB
+            Case "File Geodatabase Table"
+                eInType = convDataType.convDataTypeFGDB
+        End Select
+        m_sPlanWSPath = txtPlanWorkspace.Text
+        m_nSANameID = GetNewIDNumer(pFWS, "DX_SA_NUMBER", "SA_NUMBER")
+        If Not AddSA(txtSAData.Text, eInType, m_sInSAName, sSAName) Then Exit Sub
+        AddIndexToTable(pFWS.OpenTable(sSAName), sSAName & "_IDX", cbxSAKeyFld.Text)
+        m_nSumUniv = 0
+        m_nSumOpti = 0
+        pXML = PopulateVarsTable(False, sSAName, pFWS, CreateDX_VarsTable(m_nSANameID, pFWS, "SA"), cbxSAKeyFld.Text, cbxUniverse.Text, cbxOptValueFld.Text, m_nSumUniv, m_nSumOpti)
+        UpdateDX_SA(sSAName, txtSADesc.Text, sSAName, cbxSAKeyFld.Text, m_pSourceTable.Fields.Field(m_pSourceTable.FindField(cbxSAKeyFld.Text)).Type, cbxUniverse.Text, cbxOptValueFld.Text, pXML)
+        PopulateSAFormProps()
+        m_bCancelled = False
+        Me.Visible = False
+    End Sub
+
     Private Sub cmdBrowseSA_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdBrowseSA.Click
         'Display a browse dialog for the source attribute data
         Dim pGxObjFilter As IGxObjectFilter
@@ -226,6 +265,7 @@ Friend Class frmSourceAttribute
         Dim pGxObj As IGxObject
         Dim pMxC As ESRI.ArcGIS.Framework.IMouseCursor
         bAns = pGxDlg.DoModalOpen(Me.Handle.ToInt32(), pEnumGxObj)
+        m_bBrowseSource = True
 
         'If the dialog returned true
         If bAns = True Then
@@ -477,7 +517,7 @@ ErrorHandler:
 lRelease:
         ' Releasing the buffered insert cursor writes the pending row, so this runs on both the
         ' success and the error path.
-        If (pCursor Is Nothing) = False Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+        If (pCursor Is Nothing) = False AndAlso System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
         pTable = Nothing
         pCursor = Nothing
         pRowBuffer = Nothing

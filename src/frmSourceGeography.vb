@@ -60,7 +60,7 @@ Partial Friend Class frmSourceGeography
 
     Public ReadOnly Property AddedSource() As Boolean
         Get
-            AddedSource = m_bBrowseSource
+            AddedSource = m_bAddSource
         End Get
     End Property
     ''' <summary>
@@ -255,6 +255,39 @@ ErrorHandler:
         m_bCancelled = True
     End Sub
 	
+    ''' <summary>
+    ''' Copies the source geography into the plan workspace under the name typed, indexes its key,
+    ''' builds its variables table (single source) and records it in DX_SG.
+    ''' </summary>
+    Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        Dim pFWS As IFeatureWorkspace = m_pWorkspace
+        Dim sSGName As String = Trim(txtSGName.Text)
+        Dim pXML As System.Xml.XmlDocument = Nothing
+        Dim pKeyFld As IField
+
+        If sSGName = "" Then
+            MsgBox("Please enter a source geography name.", MsgBoxStyle.Information, "Add Source Geography")
+            Exit Sub
+        End If
+        If m_SGFC Is Nothing Or cbxSGKeyFld.Text = "" Then
+            MsgBox("Please select the source geography data and its key field.", MsgBoxStyle.Information, "Add Source Geography")
+            Exit Sub
+        End If
+        m_nSGNameID = GetNewIDNumer(pFWS, "DX_SG_NUMBER", "SG_NUMBER")
+        If Not createSG(txtSGData.Text, m_sInSGName, modConvertData.convDataType.convDataTypePersonalGDB, m_pWorkspace.PathName, sSGName) Then Exit Sub
+        AddIndexToFeatureClass(pFWS.OpenFeatureClass(sSGName), sSGName & "_IDX", cbxSGKeyFld.Text)
+        If m_bSingleDataSource Then
+            m_nSumUniv = 0
+            m_nSumOpti = 0
+            pXML = PopulateVarsTable(True, sSGName, pFWS, CreateDX_VarsTable(m_nSGNameID, pFWS, "SG"), cbxSGKeyFld.Text, cbxUniverse.Text, cbxOptimal.Text, m_nSumUniv, m_nSumOpti)
+        End If
+        pKeyFld = m_SGFC.Fields.Field(m_SGFC.FindField(cbxSGKeyFld.Text))
+        If Not UpdateDX_SG(sSGName, txtSGDesc.Text, sSGName, cbxSGKeyFld.Text, pKeyFld.Type, pKeyFld.Length, cbxUniverse.Text, cbxOptimal.Text, pXML) Then Exit Sub
+        PopulateSGFormProps()
+        m_bCancelled = False
+        Me.Visible = False
+    End Sub
+
 	Private Sub cmdLoadSG_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdLoadSG.Click
 		
 		Dim pGxObjectFilter As IGxObjectFilter
@@ -594,7 +627,7 @@ CleanUp:
         ' The insert cursor is released here on both the success path and the error path, so it
         ' does not stay open on DX_SG.
         If Not pCursor Is Nothing Then
-            System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+            If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
         End If
         pTable = Nothing
         pCursor = Nothing

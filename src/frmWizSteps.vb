@@ -152,7 +152,7 @@ Friend Class frmWizSteps
 
         ' Release the COM cursor now instead of waiting for garbage collection.
         If Not pCursor Is Nothing Then
-            System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+            If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
         End If
 		
 		pWS = Nothing
@@ -244,7 +244,7 @@ Friend Class frmWizSteps
                     'set the textbox value to the geodatabase selected by the user
                     txtPlanWorkspace.Text = dlg1Save.FileName
                     'create a plan workspace - save a new plan workspace in a new *.mdb file
-                    CreateDXWorkspace(txtPlanWorkspace.Text)
+                    modDXPlanWorkspace.CreateDXWorkspace(txtPlanWorkspace.Text)
                     'Create the auxiliary tables
                     AddPlanWSAuxiliaryTables(txtPlanWorkspace.Text)
                     'Create the folder in the same directory where the plan DB is saved.

@@ -384,7 +384,7 @@ CleanUp:
             End If
 
             'RELEASE OBJECTS
-            If pFeatCursor IsNot Nothing Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatCursor)
+            If pFeatCursor IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(pFeatCursor) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatCursor)
             pFields = Nothing
             pOIDField = Nothing
             pFeat = Nothing

@@ -156,7 +156,7 @@ Module modDXPlanWorkspace
         pCur.Flush()
         If Not pCur Is Nothing Then
             ' Frees the COM cursor now instead of waiting for garbage collection.
-            System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCur)
+            If System.Runtime.InteropServices.Marshal.IsComObject(pCur) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCur)
         End If
         pFldDefCol = Nothing
         pTable = Nothing
