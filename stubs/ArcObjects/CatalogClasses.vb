@@ -18,7 +18,8 @@ Namespace Global.ESRI.ArcGIS.Catalog
 
     ' The catalog objects for a path: "<file>" or "<file>\<dataset name>" (also with "/").
     ' A factory's object (or its child of that name) wins; otherwise the geodatabase file's datasets.
-    Public Shared Function ObjectsFromPath(path As String) As List(Of IGxObject)
+    ' The objects made for the file are attached to catalog (no parent) when one is given.
+    Public Shared Function ObjectsFromPath(path As String, Optional catalog As IGxCatalog = Nothing) As List(Of IGxObject)
       Dim result As New List(Of IGxObject)
       If String.IsNullOrEmpty(path) Then Return result
       Dim file As String = path
@@ -33,6 +34,7 @@ Namespace Global.ESRI.ArcGIS.Catalog
       For Each f As IGxObjectFactory In ObjectFactories
         Dim o As IGxObject = f.CreateObjectFromPath(file)
         If o Is Nothing Then Continue For
+        If catalog IsNot Nothing Then o.Attach(Nothing, catalog)
         If inner Is Nothing Then
           result.Add(o)
         ElseIf TypeOf o Is IGxObjectContainer Then
@@ -49,6 +51,7 @@ Namespace Global.ESRI.ArcGIS.Catalog
         Return result
       Next
       For Each d As GxDataset In GxDataset.DatasetsOfFile(file)
+        If catalog IsNot Nothing Then d.Attach(Nothing, catalog)
         If inner Is Nothing OrElse String.Equals(d.Name, inner, StringComparison.OrdinalIgnoreCase) Then result.Add(d)
       Next
       Return result

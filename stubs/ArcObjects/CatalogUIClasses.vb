@@ -33,6 +33,14 @@ Namespace Global.ESRI.ArcGIS.CatalogUI
     Public Sub SelectObject(location As IGxObject)
       m_selection.Location = location
     End Sub
+
+    ' The catalog object for "<file>" or "<file>\<name inside it>" (see GxCatalog.ObjectsFromPath), attached to
+    ' this application's catalog; Nothing when there is none.
+    Public Function GetObjectFromPath(path As String) As IGxObject
+      Dim found As List(Of IGxObject) = GxCatalog.ObjectsFromPath(path, m_catalog)
+      If found.Count = 0 Then Return Nothing
+      Return found(0)
+    End Function
   End Class
 
   Public Class GxDialog
@@ -43,6 +51,7 @@ Namespace Global.ESRI.ArcGIS.CatalogUI
     ' When not empty, DoModalOpen takes the next path from here instead of showing a dialog.
     ' A path is "<file>" or "<file>\<dataset name>"; Nothing or "" means the user cancelled.
     Public Shared ReadOnly PendingPaths As New Queue(Of String)
+    Private ReadOnly m_catalog As New GxCatalog
 
     Public Function DoModalOpen(parentWindow As Integer, ByRef Selection As IEnumGxObject) As Boolean Implements IGxDialog.DoModalOpen
       Selection = Nothing
@@ -60,7 +69,7 @@ Namespace Global.ESRI.ArcGIS.CatalogUI
       End If
       If String.IsNullOrEmpty(path) Then Return False
       Dim chosen As New GxObjectArray
-      For Each o As IGxObject In GxCatalog.ObjectsFromPath(path)
+      For Each o As IGxObject In GxCatalog.ObjectsFromPath(path, m_catalog)
         If ObjectFilter Is Nothing OrElse (ObjectFilter.CanDisplayObject(o) AndAlso ObjectFilter.CanChooseObject(o, esriDoubleClickResult.esriNone)) Then
           chosen.Insert(-1, o)
         End If

@@ -13,7 +13,16 @@ Namespace Global.ESRI.ArcGIS.Framework
 
     Protected Sub New(caption As String)
       Me.Caption = caption
+      SetShellFolders()
       AppROT.Register(Me)
+    End Sub
+
+    ' As Windows has it at start: HKCU\...\Explorer\Shell Folders\Personal = the user's documents folder
+    ' (in Mono's registry).
+    Private Shared Sub SetShellFolders()
+      Using k As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders")
+        If k.GetValue("Personal") Is Nothing Then k.SetValue("Personal", Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments))
+      End Using
     End Sub
 
     Public MustOverride ReadOnly Property Document As IDocument Implements IApplication.Document

@@ -1,0 +1,161 @@
+' The example host program: does the host's part and no more.
+'   Host.exe ArcMap <CommandClass> [file] [name inside file]
+'   Host.exe ArcCatalog <CommandClass> <plan .mdb> [plan name]
+' It makes the stand-in application, loads the project's extensions, (ArcCatalog) selects the catalog item, creates
+' garnoVan.<CommandClass>, calls OnCreate(app), prints Enabled, calls OnClick and prints what the host would show.
+Imports System.Reflection
+Imports ESRI.ArcGIS.esriSystem
+Imports ESRI.ArcGIS.Framework
+Imports ESRI.ArcGIS.ArcMapUI
+Imports ESRI.ArcGIS.Carto
+Imports ESRI.ArcGIS.Catalog
+Imports ESRI.ArcGIS.CatalogUI
+Imports ESRI.ArcGIS.Geodatabase
+Imports ESRI.ArcGIS.SystemUI
+
+Public Module Program
+  Private Const Usage As String = "usage: Host.exe ArcMap <CommandClass> [file] [name inside file]" & vbLf &
+                                  "       Host.exe ArcCatalog <CommandClass> <plan .mdb> [plan name]"
+
+  <STAThread>
+  Public Function Main(args As String()) As Integer
+    If args.Length < 2 Then
+      Console.Error.WriteLine(Usage)
+      Return 2
+    End If
+    Dim garnoVan As Assembly = GetType(Global.garnoVan.GxPlanDBFilter).Assembly
+    Dim app As HostApplication
+    Select Case args(0).ToLowerInvariant()
+      Case "arcmap"
+        app = StartArcMap(args)
+      Case "arccatalog"
+        If args.Length < 3 Then
+          Console.Error.WriteLine(Usage)
+          Return 2
+        End If
+        app = StartArcCatalog(garnoVan, args)
+        If app Is Nothing Then Return 1
+      Case Else
+        Console.Error.WriteLine(Usage)
+        Return 2
+    End Select
+
+    Dim cmdType As Type = garnoVan.GetType("garnoVan." & args(1), False, True)
+    If cmdType Is Nothing Then
+      Console.Error.WriteLine("No command class garnoVan." & args(1))
+      Return 1
+    End If
+    Dim cmd As ICommand = CType(Activator.CreateInstance(cmdType), ICommand)
+    cmd.OnCreate(app)
+    Dim enabled As Boolean = cmd.Enabled
+    Console.WriteLine("Enabled: " & enabled)
+    ' As in the host, a disabled command cannot be clicked.
+    If enabled Then cmd.OnClick()
+
+    If TypeOf app Is MxApplication Then
+      PrintMap(CType(app, MxApplication))
+    Else
+      PrintSelection(CType(app, GxApplication))
+    End If
+    app.Shutdown()
+    Return 0
+  End Function
+
+  ' ArcMap with the districting extension. A map document (.mxd) given as the file is opened; any other file is
+  ' what the next browse dialogs choose: first the file, then "<file>\<name inside file>".
+  Private Function StartArcMap(args As String()) As HostApplication
+    Dim app As New MxApplication
+    app.LoadExtension(New esriDistGenDx.DxExtension)
+    If args.Length >= 3 Then
+      Dim file As String = args(2)
+      If String.Equals(IO.Path.GetExtension(file), ".mxd", StringComparison.OrdinalIgnoreCase) Then
+        app.OpenDocument(file)
+      Else
+        GxDialog.PendingPaths.Enqueue(file)
+      End If
+      If args.Length >= 4 Then GxDialog.PendingPaths.Enqueue(file & "\" & args(3))
+    End If
+    Return app
+  End Function
+
+  ' ArcCatalog with the catalog helper extension and the plan database object factory; selects the plan database
+  ' (or the plan of that name under it).
+  Private Function StartArcCatalog(garnoVan As Assembly, args As String()) As HostApplication
+    Dim app As New GxApplication
+    app.LoadExtension(New esriDistGenGxHelp.DistGxHelp)
+    Dim factoryType As Type = garnoVan.GetType("garnoVan.GxPlanDBObjectFactory", False)
+    If factoryType Is Nothing Then
+      Console.Error.WriteLine("warning: garnoVan.GxPlanDBObjectFactory not found; plan databases are not recognised")
+    Else
+      GxCatalog.ObjectFactories.Add(CType(Activator.CreateInstance(factoryType), IGxObjectFactory))
+    End If
+    Dim path As String = args(2)
+    If args.Length >= 4 Then path = path & "\" & args(3)
+    Dim item As IGxObject = app.GetObjectFromPath(path)
+    If item Is Nothing Then
+      Console.Error.WriteLine("No catalog item for " & path)
+      Return Nothing
+    End If
+    app.SelectObject(item)
+    Return app
+  End Function
+
+  Private Function Source(ds As Object) As String
+    Dim d As IDataset = TryCast(ds, IDataset)
+    If d Is Nothing Then Return "(no data source)"
+    Return d.Workspace.PathName & " | " & d.Name
+  End Function
+
+  Private Sub PrintMap(app As MxApplication)
+    Console.WriteLine("Caption: " & app.Caption)
+    Dim map As IMap = CType(app.Document, IMxDocument).FocusMap
+    Console.WriteLine("Map: " & map.Name)
+    Console.WriteLine("Layers: " & map.LayerCount)
+    For i As Integer = 0 To map.LayerCount - 1
+      Dim l As ILayer = map.Layer(i)
+      Dim fl As IFeatureLayer = TryCast(l, IFeatureLayer)
+      Console.WriteLine("  " & l.Name & " = " & If(fl Is Nothing, "(not a feature layer)", Source(fl.FeatureClass)))
+    Next
+    Dim tables As IStandaloneTableCollection = CType(map, IStandaloneTableCollection)
+    Console.WriteLine("Tables: " & tables.StandaloneTableCount)
+    For i As Integer = 0 To tables.StandaloneTableCount - 1
+      Dim t As IStandaloneTable = tables.StandaloneTable(i)
+      Console.WriteLine("  " & t.Name & " = " & Source(t.Table))
+    Next
+  End Sub
+
+  ' The selected node and its children; for a node without children, its parent's children.
+  Private Sub PrintSelection(app As GxApplication)
+    Dim node As IGxObject = app.Selection.Location
+    If node Is Nothing Then
+      Console.WriteLine("Selected: (nothing)")
+      Exit Sub
+    End If
+    Console.WriteLine("Selected: " & node.Name & " (" & node.Category & ")")
+    If Not TypeOf node Is IGxObjectContainer AndAlso TypeOf node.Parent Is IGxObjectContainer Then
+      node = node.Parent
+      Console.WriteLine("Parent: " & node.Name & " (" & node.Category & ")")
+    End If
+    Dim container As IGxObjectContainer = TryCast(node, IGxObjectContainer)
+    If container Is Nothing Then Exit Sub
+    Dim children As IEnumGxObject = container.Children
+    Dim n As Integer = 0
+    If children IsNot Nothing Then
+      children.Reset()
+      Dim c As IGxObject = children.Next()
+      Do While c IsNot Nothing
+        Console.WriteLine("  child: " & c.Name & " (" & c.Category & ")")
+        n += 1
+        c = children.Next()
+      Loop
+    End If
+    Console.WriteLine("Children: " & n)
+    Dim cat As GxCatalog = CType(app.Catalog, GxCatalog)
+    For Each o As IGxObject In cat.Added
+      Console.WriteLine("  catalog added: " & o.Name)
+    Next
+    For Each o As IGxObject In cat.Deleted
+      Console.WriteLine("  catalog deleted: " & o.Name)
+    Next
+  End Sub
+End Module
