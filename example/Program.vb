@@ -24,6 +24,8 @@ Public Module Program
       Return 2
     End If
     Dim garnoVan As Assembly = GetType(Global.garnoVan.GxPlanDBFilter).Assembly
+    ' The catalog (tree and browse dialogs, in both applications) turns plan databases into the project's objects.
+    GxCatalog.ObjectFactories.Add(New Global.garnoVan.GxPlanDBObjectFactory)
     Dim app As HostApplication
     Select Case args(0).ToLowerInvariant()
       Case "arcmap"
@@ -78,17 +80,11 @@ Public Module Program
     Return app
   End Function
 
-  ' ArcCatalog with the catalog helper extension and the plan database object factory; selects the plan database
+  ' ArcCatalog with the catalog helper extension; selects the plan database
   ' (or the plan of that name under it).
   Private Function StartArcCatalog(garnoVan As Assembly, args As String()) As HostApplication
     Dim app As New GxApplication
     app.LoadExtension(New esriDistGenGxHelp.DistGxHelp)
-    Dim factoryType As Type = garnoVan.GetType("garnoVan.GxPlanDBObjectFactory", False)
-    If factoryType Is Nothing Then
-      Console.Error.WriteLine("warning: garnoVan.GxPlanDBObjectFactory not found; plan databases are not recognised")
-    Else
-      GxCatalog.ObjectFactories.Add(CType(Activator.CreateInstance(factoryType), IGxObjectFactory))
-    End If
     Dim path As String = args(2)
     If args.Length >= 4 Then path = path & "\" & args(3)
     Dim item As IGxObject = app.GetObjectFromPath(path)

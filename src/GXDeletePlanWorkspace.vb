@@ -160,10 +160,9 @@ Imports System.IO
         SplitPath(sPWPath, sName, sExtension, False)
         pCat.ObjectDeleted(pObj)
         pObj = Nothing
-        ' The database file goes first. The folder delete is not recursive, so a folder that still
-        ' holds files raises an error, which is handled below.
+        ' The database file goes first, then the DXM folder with the plan files in it.
         If File.Exists(sPWPath) = True Then File.Delete(sPWPath)
-        If Directory.Exists(sDXMFolder) Then Directory.Delete(sDXMFolder)
+        If Directory.Exists(sDXMFolder) Then Directory.Delete(sDXMFolder, True)
 
         pMouseCursor.SetCursor(0)
 

@@ -322,8 +322,8 @@ Public Class GxPlanDBObject
         ' If this is the first child we've added, instantiate ourselves an array object
         '   otherwise get it
         Dim pGxArray As IGxObjectArray
-        ' If the children were never loaded, the array starts with only this child. Because the
-        ' cache is then set, Children will not load the table rows afterwards.
+        ' If the children were never loaded, the array starts with only this child and is not
+        ' kept, so Children still loads the table rows (the new plan among them) afterwards.
         If m_pEnumGxObject Is Nothing Then
             pGxArray = New GxObjectArray
         Else
@@ -343,9 +343,8 @@ Public Class GxPlanDBObject
         pGxObj.Attach(Me, m_pCatalog)
 
 
-        ' InvaliD our own collection of children, and notifiy anyone listenting that we
-        '   have a new baby - I mean, add a child
         m_pEnumGxObject = pGxArray
+        ' notifiy anyone listenting that we have a new baby - I mean, add a child
 
         ' Tells catalog views a new item exists so they redraw.
         m_pCatalog.ObjectAdded(Child)

@@ -395,13 +395,10 @@ Public Class PlanFactoryGen
                 m_pApp.SaveAsDocument(CStr(varDocPath), False)
                 m_pDxExtension.IsValid = True
             Else
-                ' Outside ArcMap only an empty placeholder .mxd is written, and only when no
-                ' file of that name exists. An existing file is kept as it is.
+                ' Outside ArcMap an empty map document is saved, as GXOpenPlan makes one, and
+                ' only when no file of that name exists. An existing file is kept as it is.
                 If Not File.Exists(CStr(varDocPath)) Then
-                    Dim pStream As StreamWriter
-                    pStream = File.CreateText(CStr(varDocPath))
-                    pStream.Flush()
-                    pStream.Close()
+                    File.CreateText(CStr(varDocPath)).Close()
                 End If
             End If
 

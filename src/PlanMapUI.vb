@@ -420,7 +420,7 @@ Imports ESRI.ArcGIS.Geoprocessor
         pCopyFeat = pOrigDistricts.NextFeature
 
         Dim x As Integer
-        While Not pFeat Is Nothing Or Not pCopyFeat Is Nothing
+        While Not pFeat Is Nothing And Not pCopyFeat Is Nothing
             pFeat.Shape = pCopyFeat.Shape
             pFeat.value(pFeat.Fields.FindField("DIST_ID")) = pCopyFeat.value(pFeat.Fields.FindField("DIST_ID"))
             ' The field index comes from pFeat but is used on pCopyFeat. That works because both

@@ -593,11 +593,11 @@ eh:
                 aColHeaders.Add("Percent")
 
                 ' Row 0 holds the column headers, so grid row i shows the field name aFields(i -
-                ' 1).
-                m_frmSteps1.fg.RowCount = aFields.Count
+                ' 1), and the grid needs one row more than there are fields.
+                m_frmSteps1.fg.RowCount = aFields.Count + 1
                 m_frmSteps1.fg.ColumnCount = 3
 
-                For i = 0 To aFields.Count - 1
+                For i = 0 To aFields.Count
                     For j = 0 To 2
 
                         If i = 0 Then

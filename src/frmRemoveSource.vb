@@ -314,6 +314,7 @@ ExitSub:
         If m_pTable IsNot Nothing Then
             m_nNameIDFld = m_pTable.Fields.FindField(m_sNameIDFld)
             m_nNameFld = m_pTable.Fields.FindField(m_sNameFld)
+            cbxSource.Items.Clear()
             pCursor = m_pTable.Search(Nothing, True)
             pRow = pCursor.NextRow
             Do While pRow IsNot Nothing

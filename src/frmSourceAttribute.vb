@@ -231,7 +231,7 @@ Friend Class frmSourceAttribute
         UpdateDX_SA(sSAName, txtSADesc.Text, sSAName, cbxSAKeyFld.Text, m_pSourceTable.Fields.Field(m_pSourceTable.FindField(cbxSAKeyFld.Text)).Type, cbxUniverse.Text, cbxOptValueFld.Text, pXML)
         PopulateSAFormProps()
         m_bCancelled = False
-        Me.Visible = False
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
 
     Private Sub cmdBrowseSA_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdBrowseSA.Click

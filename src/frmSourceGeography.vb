@@ -285,7 +285,7 @@ ErrorHandler:
         If Not UpdateDX_SG(sSGName, txtSGDesc.Text, sSGName, cbxSGKeyFld.Text, pKeyFld.Type, pKeyFld.Length, cbxUniverse.Text, cbxOptimal.Text, pXML) Then Exit Sub
         PopulateSGFormProps()
         m_bCancelled = False
-        Me.Visible = False
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
 
 	Private Sub cmdLoadSG_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdLoadSG.Click

@@ -396,6 +396,7 @@ Partial Class frmWizSteps
 		'
 		'fg
 		'
+		Me.fg.AllowUserToAddRows = False
 		Me.fg.CellBorderStyle = System.Windows.Forms.DataGridViewCellBorderStyle.Raised
 		Me.fg.ColumnHeadersVisible = False
 		Me.fg.Location = New System.Drawing.Point(214, 60)

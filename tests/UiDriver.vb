@@ -20,6 +20,25 @@ Friend Class UiDriver
     m_pHandlers.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) pAction(DirectCast(f, T))))
   End Sub
 
+  ' Answers the next file dialog (Mono shows it as CommonDialog+DialogForm): types sPath as the file name, clicks sButton.
+  Public Sub OnFileDialog(ByVal sPath As String, Optional ByVal sButton As String = "Save")
+    m_pHandlers.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic),
+      Sub(f)
+        Dim aAll As New List(Of Control)
+        Dim pAdd As Action(Of Control) = Nothing
+        pAdd = Sub(c)
+                 aAll.Add(c)
+                 For Each k As Control In c.Controls
+                   pAdd(k)
+                 Next
+               End Sub
+        pAdd(f)
+        Dim pLabel As Label = aAll.OfType(Of Label)().First(Function(l) l.Text.Replace("&", "") = "File name:")
+        aAll.OfType(Of ComboBox)().OrderBy(Function(c) Math.Abs(c.Top - pLabel.Top)).First().Text = sPath
+        aAll.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = sButton).PerformClick()
+      End Sub))
+  End Sub
+
   Private Sub OnTick(sender As Object, e As EventArgs)
     For Each pForm As Form In Application.OpenForms.Cast(Of Form)().ToList()
       If Not pForm.Visible Then Continue For

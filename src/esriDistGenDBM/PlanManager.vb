@@ -21,6 +21,28 @@ Namespace Global.esriDistGenDBM
     End Function
 
     Public Sub ExportPlanGen(ByVal sPlanWSPath As String, ByVal nPlanID As Integer)
+      ' Writes the plan's assignment, one unit a line: the plan table's key (its first field other than the
+      ' OID, as plan creation lays it out) and DIST_ID, comma-delimited under a header line.
+      Dim sFile As String
+      Using pDialog As New SaveFileDialog
+        pDialog.Title = "Export Plan"
+        pDialog.Filter = "Text files (*.txt)|*.txt|All files (*.*)|*.*"
+        If pDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
+        sFile = pDialog.FileName
+      End Using
+      Dim pTable As ESRI.ArcGIS.Geodatabase.ITable = CType(New DxAdmin_ado().GetDxWorkspace(sPlanWSPath), ESRI.ArcGIS.Geodatabase.IFeatureWorkspace).OpenTable("DX_PLAN_" & nPlanID)
+      Dim nKey As Integer = 0
+      If pTable.Fields.Field(0).Type = ESRI.ArcGIS.Geodatabase.esriFieldType.esriFieldTypeOID Then nKey = 1
+      Dim nDist As Integer = pTable.FindField("DIST_ID")
+      Using pWriter As New IO.StreamWriter(sFile)
+        pWriter.WriteLine(pTable.Fields.Field(nKey).Name & ",DIST_ID")
+        Dim pCursor As ESRI.ArcGIS.Geodatabase.ICursor = pTable.Search(Nothing, False)
+        Dim pRow As ESRI.ArcGIS.Geodatabase.IRow = pCursor.NextRow
+        Do While pRow IsNot Nothing
+          pWriter.WriteLine(pRow.Value(nKey) & "," & pRow.Value(nDist))
+          pRow = pCursor.NextRow
+        Loop
+      End Using
     End Sub
 
   End Class

@@ -24,7 +24,7 @@ Namespace Global.esriDistGenDx
 
     Public ReadOnly Property GetLabelSymbol As ESRI.ArcGIS.Display.ITextSymbol Implements ILabelRenderer.GetLabelSymbol
       Get
-        Return Nothing
+        Return New ESRI.ArcGIS.Display.TextSymbol
       End Get
     End Property
 

@@ -68,6 +68,19 @@ Namespace Global.esriDistGenPlan
     ReadOnly Property DistrictNameField As Integer
   End Interface
 
+  ' The districts of a loaded plan: their count and the plan geography's name field.
+  Friend Class PlanDistricts
+    Implements IDxDistricts
+
+    Public Sub New(ByVal nCount As Integer, ByVal nNameField As Integer)
+      DistrictCount = nCount
+      DistrictNameField = nNameField
+    End Sub
+
+    Public ReadOnly Property DistrictCount As Integer Implements IDxDistricts.DistrictCount
+    Public ReadOnly Property DistrictNameField As Integer Implements IDxDistricts.DistrictNameField
+  End Class
+
   Public Class Plan
     Implements IPlanProperties
     Implements IPlan
@@ -137,8 +150,34 @@ Namespace Global.esriDistGenPlan
       End Get
     End Property
 
+    ' Puts the plan in the map: the source geography joined to the plan table on the key (so "<PlanTable>.<field>"
+    ' works in its selections and renderer), the plan geography on top with the district renderer and labels, and
+    ' the plan table as a standalone table. False when a dataset of the plan cannot be opened.
     Public Function LoadData(ByVal pMxDoc As IMxDocument, ByVal pMap As IMap, ByVal pFWS As IFeatureWorkspace) As Boolean Implements IPlan.LoadData
-      Return False
+      Try
+        Dim pPlanTable As ITable = pFWS.OpenTable(PlanTable)
+        Dim pSourceLayer As New FeatureLayer With {.FeatureClass = pFWS.OpenFeatureClass(CensusGeogTable), .Name = CensusGeogName}
+        pSourceLayer.AddJoin(pPlanTable, SGKeyFld, SGKeyFld)
+
+        Dim pPlanFC As IFeatureClass = pFWS.OpenFeatureClass(PlanGeogTable)
+        Dim pPlanLayer As New FeatureLayer With {.FeatureClass = pPlanFC, .Name = PlanName}
+        pPlanLayer.Renderer = New esriDistGenDx.PlanRenderer With {.Category = "District", .SymbologyType = SymbologyType, .FillType = FillType, .DisplayLabels = True}
+        Dim pLabels As IAnnotateLayerProperties = Nothing
+        pPlanLayer.AnnotationProperties.QueryItem(0, pLabels, Nothing, Nothing)
+        CType(pLabels, ILabelEngineLayerProperties).Expression = "[DIST_NAME]"
+        pPlanLayer.DisplayAnnotation = True
+
+        pMap.AddLayer(pSourceLayer)
+        pMap.AddLayer(pPlanLayer)
+        CType(pMap, IStandaloneTableCollection).AddStandaloneTable(New StandaloneTable With {.Table = pPlanTable})
+
+        m_pSourceLayer = pSourceLayer
+        m_pDistricts = New PlanDistricts(NumDistricts, pPlanFC.FindField("DIST_NAME"))
+        Return True
+      Catch ex As Exception
+        Global.garnoVan.WriteLog.Write2Log("LoadData " & PlanName & ": " & ex.Message)
+        Return False
+      End Try
     End Function
 
   End Class

@@ -43,9 +43,10 @@ Namespace Global.esriDistWZF
 
     Public Property WizStepManager As IEWzStepManager
 
-    ' In twips.
-    Public ReadOnly Property MinWidth As Integer = 7000
-    Public ReadOnly Property MinHeight As Integer = 5000
+    ' In twips: room for a step's panel (497 x 326 pixels) above the button row.
+    Public ReadOnly Property MinWidth As Integer = CInt(Microsoft.VisualBasic.Compatibility.VB6.PixelsToTwipsX(503))
+    Public ReadOnly Property MinHeight As Integer = CInt(Microsoft.VisualBasic.Compatibility.VB6.PixelsToTwipsY(326 + BUTTON_ROW))
+    Private Const BUTTON_ROW As Integer = 32
 
     Public ReadOnly Property CurrentStep As IEWzStep
       Get
@@ -54,10 +55,11 @@ Namespace Global.esriDistWZF
     End Property
 
     Public Sub New()
-      Controls.Add(m_pPage)
       For Each pButton As Button In {cmdHelp, cmdCancel, cmdBack, cmdNext, cmdFinish}
         Controls.Add(pButton)
       Next
+      ' Added last, so it lies behind the buttons.
+      Controls.Add(m_pPage)
       LayoutControls()
     End Sub
 
@@ -140,7 +142,6 @@ Namespace Global.esriDistWZF
     End Sub
 
     Private Sub LayoutControls()
-      Const BUTTON_ROW As Integer = 32
       m_pPage.SetBounds(0, 0, Width, Math.Max(0, Height - BUTTON_ROW))
       Dim x As Integer = Width - 8
       For Each pButton As Button In {cmdFinish, cmdNext, cmdBack, cmdCancel, cmdHelp}

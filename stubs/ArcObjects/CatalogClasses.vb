@@ -11,14 +11,18 @@ Namespace Global.ESRI.ArcGIS.Catalog
     End Sub
     Public Sub ObjectDeleted([object] As IGxObject) Implements IGxCatalog.ObjectDeleted
       Deleted.Add([object])
+      If Selection IsNot Nothing AndAlso Selection.Location Is [object] Then Selection.Location = Nothing
     End Sub
+    ' The selection of the application showing this catalog: a deleted node is no longer selected.
+    Public Property Selection As GxSelection
 
     ' Factories asked first, in order, to turn a file into a catalog object.
     Public Shared ReadOnly ObjectFactories As New List(Of IGxObjectFactory)
 
     ' The catalog objects for a path: "<file>" or "<file>\<dataset name>" (also with "/").
     ' A factory's object (or its child of that name) wins; otherwise the geodatabase file's datasets.
-    ' The objects made for the file are attached to catalog (no parent) when one is given.
+    ' The objects made for the file are attached to catalog when one is given; a factory's object then has the
+    ' file's folder as its parent.
     Public Shared Function ObjectsFromPath(path As String, Optional catalog As IGxCatalog = Nothing) As List(Of IGxObject)
       Dim result As New List(Of IGxObject)
       If String.IsNullOrEmpty(path) Then Return result
@@ -34,7 +38,7 @@ Namespace Global.ESRI.ArcGIS.Catalog
       For Each f As IGxObjectFactory In ObjectFactories
         Dim o As IGxObject = f.CreateObjectFromPath(file)
         If o Is Nothing Then Continue For
-        If catalog IsNot Nothing Then o.Attach(Nothing, catalog)
+        If catalog IsNot Nothing Then o.Attach(New GxFolder(System.IO.Path.GetDirectoryName(file)).AddChild(o), catalog)
         If inner Is Nothing Then
           result.Add(o)
         ElseIf TypeOf o Is IGxObjectContainer Then
@@ -56,6 +60,92 @@ Namespace Global.ESRI.ArcGIS.Catalog
       Next
       Return result
     End Function
+  End Class
+
+  ' A folder as the catalog shows it: the parent of the objects made for a file in it.
+  Public Class GxFolder
+    Implements IGxObject, IGxObjectContainer
+    Private ReadOnly m_path As String
+    Private ReadOnly m_children As New GxObjectArray
+
+    Public Sub New(path As String)
+      m_path = path
+    End Sub
+
+    ' Returns the folder itself (the child's parent to attach to).
+    Public Function AddChild(Child As IGxObject) As IGxObject Implements IGxObjectContainer.AddChild
+      m_children.Insert(-1, Child)
+      Return Me
+    End Function
+    Public Sub DeleteChild(Child As IGxObject) Implements IGxObjectContainer.DeleteChild
+      For i As Integer = 0 To m_children.Count - 1
+        If m_children.Item(i) Is Child Then
+          m_children.Remove(i)
+          Exit For
+        End If
+      Next
+    End Sub
+    Public ReadOnly Property Children As IEnumGxObject Implements IGxObjectContainer.Children
+      Get
+        Return m_children
+      End Get
+    End Property
+    Public ReadOnly Property AreChildrenViewable As Boolean Implements IGxObjectContainer.AreChildrenViewable
+      Get
+        Return True
+      End Get
+    End Property
+    Public ReadOnly Property HasChildren As Boolean Implements IGxObjectContainer.HasChildren
+      Get
+        Return m_children.Count > 0
+      End Get
+    End Property
+    Public Sub Attach(ByVal Parent As IGxObject, ByVal pCatalog As IGxCatalog) Implements IGxObject.Attach
+    End Sub
+    Public Sub Detach() Implements IGxObject.Detach
+    End Sub
+    Public Sub Refresh() Implements IGxObject.Refresh
+    End Sub
+    Public ReadOnly Property BaseName As String Implements IGxObject.BaseName
+      Get
+        Return System.IO.Path.GetFileName(m_path)
+      End Get
+    End Property
+    Public ReadOnly Property Category As String Implements IGxObject.Category
+      Get
+        Return "Folder"
+      End Get
+    End Property
+    Public ReadOnly Property ClassID As UID Implements IGxObject.ClassID
+      Get
+        Return Nothing
+      End Get
+    End Property
+    Public ReadOnly Property FullName As String Implements IGxObject.FullName
+      Get
+        Return m_path
+      End Get
+    End Property
+    Public ReadOnly Property InternalObjectName As IName Implements IGxObject.InternalObjectName
+      Get
+        Return Nothing
+      End Get
+    End Property
+    Public ReadOnly Property IsValid As Boolean Implements IGxObject.IsValid
+      Get
+        Return System.IO.Directory.Exists(m_path)
+      End Get
+    End Property
+    Public ReadOnly Property Name As String Implements IGxObject.Name
+      Get
+        Return BaseName
+      End Get
+    End Property
+    Public ReadOnly Property Parent As IGxObject Implements IGxObject.Parent
+      Get
+        Return Nothing
+      End Get
+    End Property
   End Class
 
   Public Class GxSelection

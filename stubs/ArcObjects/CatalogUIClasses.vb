@@ -9,6 +9,7 @@ Namespace Global.ESRI.ArcGIS.CatalogUI
 
     Public Sub New()
       MyBase.New("ArcCatalog")
+      m_catalog.Selection = m_selection
     End Sub
 
     Public Overrides ReadOnly Property Document As IDocument

@@ -114,12 +114,13 @@ Namespace Global.ESRI.ArcGIS.Framework
         s_apps.Remove(app)
       End SyncLock
     End Sub
-    ' The application the project code runs in: the first one still running.
+    ' The application the project code runs in: the one started last that is still running (an ArcMap started
+    ' from the catalog runs the code from then on, as its own process would).
     Public Shared ReadOnly Property Running As IApplication
       Get
         SyncLock s_apps
           If s_apps.Count = 0 Then Return Nothing
-          Return s_apps(0)
+          Return s_apps(s_apps.Count - 1)
         End SyncLock
       End Get
     End Property

@@ -1,0 +1,84 @@
+Imports Mono.Data.Sqlite
+Imports ESRI.ArcGIS.Catalog
+Imports ESRI.ArcGIS.CatalogUI
+Imports ESRI.ArcGIS.SystemUI
+
+' Plan databases and plans in the catalog (GxPlanDBObjectFactory, GxPlanDBObject, GxPlanObject) and
+' Delete Plan Workspace.
+Public Class CatalogTests
+
+  ' The catalog application with the plan database factory registered, as the host registers it.
+  Private Shared Function CatalogAppWithFactory() As GxApplication
+    If Not GxCatalog.ObjectFactories.OfType(Of garnoVan.GxPlanDBObjectFactory)().Any() Then
+      GxCatalog.ObjectFactories.Add(New garnoVan.GxPlanDBObjectFactory)
+    End If
+    Return NewCatalogApp()
+  End Function
+
+  Private Shared Sub AddPlanRow(ByVal sMdb As String, ByVal nPlanID As Integer, ByVal sPlanName As String)
+    Using pConn As New SqliteConnection("Data Source=" & sMdb)
+      pConn.Open()
+      Using pCmd As New SqliteCommand("INSERT INTO DX_PLAN_DATA (PLAN_ID, PLAN_NAME) VALUES (@id, @name)", pConn)
+        pCmd.Parameters.AddWithValue("@id", nPlanID)
+        pCmd.Parameters.AddWithValue("@name", sPlanName)
+        pCmd.ExecuteNonQuery()
+      End Using
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub PlanDatabase_ListsOnePlanObjectPerPlanDataRow()
+    Dim pApp As GxApplication = CatalogAppWithFactory()
+    Dim sMdb As String = NewPlanWorkspace("county")
+    AddPlanRow(sMdb, 5, "North")
+    AddPlanRow(sMdb, 9, "South")
+
+    Dim pNode As IGxObject = pApp.GetObjectFromPath(sMdb)
+    Assert.Equal("county.mdb", pNode.Name)
+    Assert.Equal(sMdb, CType(pNode, garnoVan.GxPlanDBObject).CurrentPath)
+
+    Dim aPlans As New List(Of garnoVan.GxPlanObject)
+    Dim pChildren As IEnumGxObject = CType(pNode, IGxObjectContainer).Children
+    pChildren.Reset()
+    Dim pChild As IGxObject = pChildren.Next()
+    Do While pChild IsNot Nothing
+      Assert.Same(pNode, pChild.Parent)
+      aPlans.Add(CType(pChild, garnoVan.GxPlanObject))
+      pChild = pChildren.Next()
+    Loop
+    Assert.Equal({"North 5", "South 9"}, aPlans.Select(Function(p) CType(p, IGxObject).Name & " " & p.PlanID))
+  End Sub
+
+  <Fact>
+  Public Sub DeletePlanWorkspace_NoKeepsAll_YesRemovesNodeMdbAndDxmFolder()
+    Dim pApp As GxApplication = CatalogAppWithFactory()
+    Dim sMdb As String = NewPlanWorkspace("county")
+    Dim sDXM As String = garnoVan.Utilities.GetDXMFolder(sMdb)
+    File.WriteAllText(Path.Combine(sDXM, "North.xml"), "<plan/>")
+    File.WriteAllText(Path.Combine(sDXM, "North.mxd"), "")
+    Dim pNode As IGxObject = pApp.GetObjectFromPath(sMdb)
+    Dim pFolder As IGxObjectContainer = pNode.Parent
+    pApp.SelectObject(pNode)
+    Dim pCmd As ICommand = New garnoVan.GXDeletePlanWorkspace
+    pCmd.OnCreate(pApp)
+    Assert.True(pCmd.Enabled)
+
+    Using d As New UiDriver
+      d.Answers.Enqueue(System.Windows.Forms.DialogResult.No)
+      pCmd.OnClick()
+      Assert.True(File.Exists(sMdb))
+      Assert.True(File.Exists(Path.Combine(sDXM, "North.xml")))
+      Assert.Same(pFolder, pNode.Parent)
+
+      pCmd.OnClick()
+      Assert.Equal(2, d.Messages.Count)
+      Assert.All(d.Messages, Sub(m) Assert.Contains("Do you really want to delete COUNTY.MDB?", m))
+    End Using
+    Assert.False(File.Exists(sMdb))
+    Assert.False(Directory.Exists(sDXM))
+    Assert.Null(pNode.Parent)
+    Assert.Null(pFolder.Children.Next())
+    Assert.Contains(pNode, CType(pApp.Catalog, GxCatalog).Deleted)
+  End Sub
+
+End Class

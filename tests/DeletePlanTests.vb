@@ -1,0 +1,3 @@
+Public Class DeletePlanTests
+
+End Class

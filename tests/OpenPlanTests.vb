@@ -1,0 +1,3 @@
+Public Class OpenPlanTests
+
+End Class
