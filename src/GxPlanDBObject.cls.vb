@@ -343,7 +343,6 @@ Public Class GxPlanDBObject
         pGxObj.Attach(Me, m_pCatalog)
 
 
-        m_pEnumGxObject = pGxArray
         ' notifiy anyone listenting that we have a new baby - I mean, add a child
 
         ' Tells catalog views a new item exists so they redraw.

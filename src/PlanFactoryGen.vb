@@ -398,7 +398,9 @@ Public Class PlanFactoryGen
                 ' Outside ArcMap an empty map document is saved, as GXOpenPlan makes one, and
                 ' only when no file of that name exists. An existing file is kept as it is.
                 If Not File.Exists(CStr(varDocPath)) Then
-                    File.CreateText(CStr(varDocPath)).Close()
+                    Dim pNewDoc As IDocument = New MxDocument
+                    pNewDoc.Parent.SaveDocument(CStr(varDocPath))
+                    pNewDoc.Parent.Shutdown()
                 End If
             End If
 

@@ -6,15 +6,14 @@ Imports Mono.Data.Sqlite
 ' Create New Plan, part 2: what Finish builds (PlanFactoryGen.MakeNewPlan from "If m_bFinished").
 Public Class PlanTests
 
-  ' Walks the Create New Plan wizard through its own pages: the workspace (the one open in the session, or typed),
+  ' Walks the Create New Plan wizard through its own pages: the workspace (the session's one in the map, the selected database in the catalog),
   ' the name, the single-source geography, caption and district count, the suggested target, then Finish. Each
   ' click is posted on its own so the driver can answer the message boxes it raises.
-  Friend Shared Sub FinishWizard(ByVal f As garnoVan.FWizard, ByVal sWS As String, ByVal sPlan As String)
+  Friend Shared Sub FinishWizard(ByVal f As garnoVan.FWizard, ByVal sPlan As String)
     Dim pWiz As esriDistWZF.Wizard = f.Wizard1
     Dim Ctl = Function(sName As String) pWiz.CurrentStep.Control.Controls.Find(sName, True)(0)
     Dim aSteps As New Queue(Of Action)
     aSteps.Enqueue(Sub()
-                     If Ctl("txtPlanWorkspace").Text = "" Then Ctl("txtPlanWorkspace").Text = sWS
                      Ctl("txtPlanName").Text = sPlan
                      pWiz.cmdNext.PerformClick()
                    End Sub)
@@ -33,7 +32,7 @@ Public Class PlanTests
     RunSteps(f, aSteps)
   End Sub
 
-  Private Shared Sub RunSteps(ByVal f As Form, ByVal aSteps As Queue(Of Action))
+  Friend Shared Sub RunSteps(ByVal f As Form, ByVal aSteps As Queue(Of Action))
     If aSteps.Count = 0 OrElse f.IsDisposed OrElse Not f.Visible Then Return
     f.BeginInvoke(Sub()
                     aSteps.Dequeue()()
@@ -52,7 +51,7 @@ Public Class PlanTests
     pCmd.OnCreate(pApp)
     Using pOwn As UiDriver = If(d Is Nothing, New UiDriver, Nothing)
       Dim pDriver As UiDriver = If(d, pOwn)
-      pDriver.OnForm(Of garnoVan.FWizard)(Sub(f) FinishWizard(f, sWS, sPlan))
+      pDriver.OnForm(Of garnoVan.FWizard)(Sub(f) FinishWizard(f, sPlan))
       pCmd.OnClick()
     End Using
     Return pApp
@@ -123,7 +122,7 @@ Public Class PlanTests
       Dim pCmd As ESRI.ArcGIS.SystemUI.ICommand = New garnoVan.GXCreateNewPlan
       pCmd.OnCreate(pApp)
       Using d As New UiDriver
-        d.OnForm(Of garnoVan.FWizard)(Sub(f) FinishWizard(f, sWS, "PlanB"))
+        d.OnForm(Of garnoVan.FWizard)(Sub(f) FinishWizard(f, "PlanB"))
         pCmd.OnClick()
       End Using
       Dim aNames As New List(Of String)

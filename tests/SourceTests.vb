@@ -38,6 +38,15 @@ Public Class SourceTests
     Return aRows
   End Function
 
+  Private Shared Function Cell(ByVal x As Object) As String
+    Return If(TypeOf x Is Byte(), "<blob>", If(IsDBNull(x), "", CStr(x)))
+  End Function
+
+  ' Rows of a table of the workspace, each as "a|b|c".
+  Private Shared Function Rows(ByVal sPath As String, ByVal sSql As String) As List(Of String)
+    Return Query(sPath, sSql).Select(Function(r) String.Join("|", r.Select(AddressOf Cell))).ToList()
+  End Function
+
   <Fact>
   Public Sub SourceGeographyOK_CopiesTracts_RecordsDX_SG_AndListsIt()
     Dim sPlanWS As String = NewPlanWorkspace()
@@ -49,17 +58,18 @@ Public Class SourceTests
         Sub(g)
           GxDialog.PendingPaths.Enqueue(sSource & "\tracts")
           g.cmdLoadSG.PerformClick()
-          g.txtSGName.Text = "Tracts 2020"
+          g.txtSGName.Text = "Tracts2020"
           g.txtSGDesc.Text = "four squares"
           g.cmdOK.PerformClick()
         End Sub)
       f.cmdSG.PerformClick()
-      Console.WriteLine(String.Join(" | ", d.Messages))
-      Assert.Equal("Tracts 2020", f.cbxSG.Text)
     End Using
-    For Each r In Query(sPlanWS, "SELECT * FROM DX_SG")
-      Console.WriteLine(String.Join(", ", r.Select(Function(x) If(TypeOf x Is Byte(), "<blob>", CStr(If(IsDBNull(x), "null", x))))))
-    Next
+    Assert.Equal("Tracts2020", f.cbxSG.Text)
+    Assert.True(f.AddedSource)
+    Assert.Equal({"1|Tracts2020|four squares|Tracts2020|TRACT_ID|1|0|POP|POP|1000|1000|<blob>|4"}, Rows(sPlanWS, "SELECT * FROM DX_SG"))
+    Assert.Equal({"1"}, Rows(sPlanWS, "SELECT SG_NUMBER FROM DX_SG_NUMBER"))
+    Assert.Equal({"1|100|50|1", "4|400|200|1"}, Rows(sPlanWS, "SELECT TRACT_ID, POP, VAP, length(SHAPE) > 0 FROM Tracts2020 WHERE TRACT_ID IN (1, 4) ORDER BY TRACT_ID"))
+    Assert.Equal({"POP|SUM|ON", "POP_P|PER|OFF", "VAP|SUM|ON", "VAP_P|PER|OFF"}, Rows(sPlanWS, "SELECT DXVAR, TYPE, STATUS FROM DX_VARS_SG_1"))
   End Sub
 
   <Fact>
@@ -76,12 +86,38 @@ Public Class SourceTests
           g.cmdOK.PerformClick()
         End Sub)
       f.cmdSA.PerformClick()
-      Console.WriteLine(String.Join(" | ", d.Messages))
-      Assert.Equal("TractPop", f.cbxSA.Text)
     End Using
-    For Each r In Query(sPlanWS, "SELECT * FROM DX_SA")
-      Console.WriteLine(String.Join(", ", r.Select(Function(x) If(TypeOf x Is Byte(), "<blob>", CStr(If(IsDBNull(x), "null", x))))))
-    Next
+    Assert.Equal("TractPop", f.cbxSA.Text)
+    Assert.True(f.AddedSource)
+    Assert.Equal({"1|TractPop||TractPop|TRACT_ID|1|POP|POP|1000|1000|<blob>"}, Rows(sPlanWS, "SELECT * FROM DX_SA"))
+    Assert.Equal({"1"}, Rows(sPlanWS, "SELECT SA_NUMBER FROM DX_SA_NUMBER"))
+    Assert.Equal(4, Rows(sPlanWS, "SELECT * FROM TractPop").Count)
+    Assert.Equal({"POP|SUM|ON", "POP_P|PER|OFF", "BLACK|SUM|ON", "BLACK_P|PER|OFF"}, Rows(sPlanWS, "SELECT DXVAR, TYPE, STATUS FROM DX_VARS_SA_1"))
+  End Sub
+
+  <Fact>
+  Public Sub SourceForms_RefuseEmptyNameAndMissingKeyField()
+    Dim sPlanWS As String = NewPlanWorkspace()
+    Dim f = NewStepsForm(sPlanWS)
+    Using d As New UiDriver
+      ' Posted, so the message boxes they raise are answered by the driver's timer.
+      d.OnForm(Of garnoVan.frmSourceGeography)(Sub(g) g.BeginInvoke(New Action(
+        Sub()
+          g.cmdOK.PerformClick()
+          g.Close()
+        End Sub)))
+      d.OnForm(Of garnoVan.frmSourceAttribute)(Sub(g) g.BeginInvoke(New Action(
+        Sub()
+          g.txtSATableName.Text = "TractPop"
+          g.cmdOK.PerformClick()
+          g.Close()
+        End Sub)))
+      f.cmdSG.PerformClick()
+      f.cmdSA.PerformClick()
+      Assert.Equal({"Please enter a source geography name.", "Please select the source attribute data and its key field."},
+                   d.Messages.Select(Function(m) m.Trim()))
+    End Using
+    Assert.Empty(Rows(sPlanWS, "SELECT SG_NAME FROM DX_SG UNION ALL SELECT SA_NAME FROM DX_SA"))
   End Sub
 
 End Class

@@ -20,6 +20,11 @@ Public Class WizardTests
     Return CType(w.Controls.Find(sName, True)(0), T)
   End Function
 
+  ' Runs the walk from the wizard window's message loop (not the driver's timer), so nested dialogs get driven.
+  Private Shared Sub OnWizard(ByVal d As UiDriver, ByVal pWalk As Action(Of garnoVan.FWizard, esriDistWZF.Wizard))
+    d.OnForm(Of garnoVan.FWizard)(Sub(w) w.BeginInvoke(New Action(Sub() pWalk(w, w.Wizard1))))
+  End Sub
+
   <Fact>
   Public Sub CreateNewPlan_WizardWalksToFinish_FillsPlanProperties()
     Dim sPlanWS As String = NewPlanWorkspace()
@@ -40,45 +45,65 @@ Public Class WizardTests
           GxDialog.PendingPaths.Enqueue(sSource & "\tract_pop")
           g.cmdBrowseSA.PerformClick()
           g.txtSATableName.Text = "TractPop"
-          Console.WriteLine("DBG SA handler " & g.cbxSAKeyFld.Text & g.cmdOK.CanSelect)
           g.cmdOK.PerformClick()
-          Console.WriteLine("DBG SA handler done " & g.FormCancelled & g.Visible)
         End Sub)
-      d.OnForm(Of garnoVan.FWizard)(Sub(w) w.BeginInvoke(New Action(
-        Sub()
-          Dim wz As esriDistWZF.Wizard = w.Wizard1
-          Try
+      OnWizard(d,
+        Sub(w, wz)
           aPages.Add(wz.CurrentStep.Control.Name)
           Ctl(Of TextBox)(w, "txtPlanName").Text = "PlanA"
           wz.cmdNext.PerformClick()
           aPages.Add(wz.CurrentStep.Control.Name)
-          Console.WriteLine("DBG before SG " & String.Join(" | ", d.Messages))
           Ctl(Of Button)(w, "cmdSG").PerformClick()
-          Console.WriteLine("DBG after SG " & String.Join(" | ", d.Messages))
           Ctl(Of Button)(w, "cmdSA").PerformClick()
-          Console.WriteLine("DBG after SA " & String.Join(" | ", d.Messages) & Ctl(Of ComboBox)(w, "cbxSA").Text & "/" & Ctl(Of ComboBox)(w, "cbxSG").Text & wz.cmdNext.Enabled & wz.cmdNext.CanSelect & wz.cmdNext.Visible)
           wz.cmdNext.PerformClick()
-          Console.WriteLine("DBG after Next " & String.Join(" | ", d.Messages) & wz.CurrentStep.GetType().Name)
           aPages.Add(wz.CurrentStep.Control.Name)
           Ctl(Of ComboBox)(w, "cbxNumDist").Text = "2"
           wz.cmdNext.PerformClick()
-          aPages.Add(wz.CurrentStep.Control.Name & "=" & Ctl(Of TextBox)(w, "TxtOptiTarget").Text)
+          aPages.Add(wz.CurrentStep.Control.Name & " " & Ctl(Of TextBox)(w, "TxtOptiTarget").Text)
           wz.cmdNext.PerformClick()
           aPages.Add(wz.CurrentStep.Control.Name)
-          Dim fg = Ctl(Of DataGridView)(w, "fg")
-          Console.WriteLine("DBG fg " & fg.Rows.Count & " " & fg.AllowUserToAddRows & " " & String.Join(",", fg.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value))))
           wz.cmdFinish.PerformClick()
-          Catch ex2 As Exception
-            Console.WriteLine("DBG " & ex2.ToString())
-          End Try
-        End Sub)))
-      Dim ex = Record.Exception(Sub() cmd.OnClick())
-      Console.WriteLine(String.Join(" / ", aPages))
-      Console.WriteLine(String.Join(" | ", d.Messages))
-      Console.WriteLine(If(ex Is Nothing, "no exception", ex.ToString()))
+        End Sub)
+      ' Building the plan after Finish is another job's; only the properties Finish leaves are read here.
+      Record.Exception(Sub() cmd.OnClick())
     End Using
+    Assert.Equal({"panelPlanName", "panelDS1Or2", "panelDistrictInfo", "panelOptimalVal 500", "panelFields"}, aPages)
     Dim p As esriDistGenPlan.IPlanProperties = CType(pExt.Plan, esriDistGenPlan.IPlanProperties)
-    Console.WriteLine(p.PlanName & ";" & p.PlanWorkspacePath & ";" & p.CensusGeogName & ";" & p.CensusAttrName & ";" & p.NumDistricts & ";" & p.IdealPop & ";" & p.VarSetsXml)
+    Assert.Equal({"PlanA", sPlanWS, "Tracts", "TractPop", "TRACT_ID", "TRACT_ID", "District"},
+                 {p.PlanName, p.PlanWorkspacePath, p.CensusGeogName, p.CensusAttrName, p.SGKeyFld, p.SAKeyFld, p.DistrictCaption})
+    Assert.Equal({1.0, 2, 1000, 1000, 500}, {CDbl(p.CensusGeogType), p.NumDistricts, p.TotalPop, p.TotalTargetValue, p.IdealPop})
+    ' BLACK is the only (so the last) candidate field of the grid; it must become a plan variable.
+    Assert.Contains("<var name=""BLACK"" dxtype=""SUM""", p.VarSetsXml)
+    Assert.Contains("<var name=""POP_DEV""", p.VarSetsXml)
+  End Sub
+
+  <Fact>
+  Public Sub PlanNamePage_RefusesEmptyAndTakenNames_AndCancelClosesOnlyAfterYes()
+    Dim sPlanWS As String = NewPlanWorkspace()
+    SourceTests.Query(sPlanWS, "INSERT INTO DX_PLAN_DATA (PLAN_ID, PLAN_NAME) VALUES (1, 'Taken')")
+    Dim pExt As esriDistGenDx.DxExtension = Nothing
+    Dim cmd As ICommand = NewPlanCommand(sPlanWS, pExt)
+    Dim aPages As New List(Of String)
+    Using d As New UiDriver
+      OnWizard(d,
+        Sub(w, wz)
+          wz.cmdNext.PerformClick()
+          Ctl(Of TextBox)(w, "txtPlanName").Text = "Taken"
+          wz.cmdNext.PerformClick()
+          aPages.Add(wz.CurrentStep.Control.Name)
+          d.Answers.Enqueue(DialogResult.No)
+          wz.cmdCancel.PerformClick()
+          aPages.Add(CStr(w.Visible))
+          wz.cmdCancel.PerformClick()
+        End Sub)
+      cmd.OnClick()
+      Assert.Equal({"Please enter a plan name.",
+                    "Plan with the name Taken exists in the plan database. Please enter a different plan name.",
+                    "Do you really want to cancel?", "Do you really want to cancel?"},
+                   d.Messages.Select(Function(m) m.Trim()))
+    End Using
+    Assert.Equal({"panelPlanName", "True"}, aPages)
+    Assert.Null(CType(pExt.Plan, esriDistGenPlan.IPlanProperties).PlanName)
   End Sub
 
 End Class

@@ -16,7 +16,19 @@ Namespace Global.esriDistGenDBM
       pPlanProps.History = pPlanProps.History & sAction & " " & sPlanName & " " & Format(Now, "yyyy-MM-dd HH:mm:ss") & vbCrLf
     End Sub
 
+    ' Starts the map application on the plan's document, as the host starts ArcMap with a document: the
+    ' districting extension is loaded, the document opened, and the extension loads the plan the document is of.
     Public Function OpenPlanGen(ByVal sMxdPath As String) As Boolean
+      Dim pApp As New ESRI.ArcGIS.ArcMapUI.MxApplication
+      Dim pExt As New esriDistGenDx.DxExtension
+      Try
+        pApp.LoadExtension(pExt)
+        pApp.OpenDocument(sMxdPath)
+        If pExt.OpenPlanDocument() Then Return True
+      Catch ex As Exception
+        Global.garnoVan.WriteLog.Write2Log("OpenPlanGen " & sMxdPath & ": " & ex.Message)
+      End Try
+      pApp.Shutdown()
       Return False
     End Function
 

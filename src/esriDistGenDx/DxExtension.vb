@@ -37,6 +37,43 @@ Namespace Global.esriDistGenDx
     Public Property SAFormProperties As esriDistGenPlan.ISAFormProperties Implements IDxExtension.SAFormProperties
     Public Property SGFormProperties As esriDistGenPlan.ISGFormProperties Implements IDxExtension.SGFormProperties
 
+    ' The open document is a plan's (<plan workspace base><dxm suffix>\<plan>.mxd beside <plan>.xml): loads that plan
+    ' into the document's map in place of what it held, as Open Plan does. False when it is no plan document.
+    Friend Function OpenPlanDocument() As Boolean
+      Dim sDoc As String = m_pApp.Templates.Item(m_pApp.Templates.Count - 1)
+      Dim nCut As Integer = sDoc.LastIndexOfAny({"\"c, "/"c})
+      Dim sFolder As String = sDoc.Substring(0, nCut)
+      Dim sPlanName As String = IO.Path.GetFileNameWithoutExtension(sDoc.Substring(nCut + 1))
+      Dim nFolderCut As Integer = sFolder.LastIndexOfAny({"\"c, "/"c})
+      Dim sBase As String = sFolder.Substring(nFolderCut + 1)
+      If Not sBase.EndsWith(Global.garnoVan.InitMain.g_sDXMSuffix) Then Return False
+      Dim sWS As String = sFolder.Substring(0, nFolderCut + 1) & sBase.Substring(0, sBase.Length - Global.garnoVan.InitMain.g_sDXMSuffix.Length) & ".mdb"
+
+      Dim pProps As esriDistGenPlan.IPlanProperties = Plan
+      pProps.PlanName = sPlanName
+      pProps.PlanWorkspacePath = sWS
+      PlanWorkspace = New esriDistGenDBM.PlanWorkspace With {.ActivePlan = pProps}
+      If Not PlanWorkspace.LoadPlanXML(pProps) Then Return False
+      pProps.PlanWorkspacePath = sWS
+      SymbologyType = pProps.SymbologyType
+      FillType = pProps.FillType
+      Workspace = New esriDistGenDBM.DxAdmin_ado().GetDxWorkspace(sWS)
+      PGDBFile = sWS
+
+      Dim pDoc As ESRI.ArcGIS.ArcMapUI.IMxDocument = m_pApp.Document
+      Dim pMap As ESRI.ArcGIS.Carto.IMap = pDoc.FocusMap
+      pMap.ClearLayers()
+      CType(pMap, ESRI.ArcGIS.Carto.IStandaloneTableCollection).RemoveAllStandaloneTables()
+      If Not Plan.LoadData(pDoc, pMap, Workspace) Then Return False
+      Global.garnoVan.SGFunctions.UpdateSourceRenderer(Plan)
+      Global.garnoVan.Utilities.DisplayCaption(m_pApp, pProps)
+      PlanStatistics = New PlanStatistics With {.CurrPlanProps = pProps, .EnableTransactions = EnableUndoRedo}
+      PlanStatistics.PopulateAllStatsForm()
+      Call New esriDistGenDW.DockWinChart().ForceUpdateChart("Current Statistics")
+      IsValid = True
+      Return True
+    End Function
+
     ' The plan layers are loaded by IPlan.LoadData; nothing else has to be selected here.
     Public Sub CompletePlan() Implements IDxExtension.CompletePlan
     End Sub
