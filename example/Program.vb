@@ -59,6 +59,15 @@ Public Module Program
     Else
       PrintSelection(CType(app, GxApplication))
     End If
+    ' A map application the command started (a plan opened from the catalog) shows its map too.
+    Dim rot As New AppROT
+    For i As Integer = rot.Count - 1 To 0 Step -1
+      Dim started As MxApplication = TryCast(rot.Item(i), MxApplication)
+      If started Is Nothing OrElse started Is app Then Continue For
+      Console.WriteLine("Started ArcMap:")
+      PrintMap(started)
+      started.Shutdown()
+    Next
     app.Shutdown()
     Return 0
   End Function

@@ -6,6 +6,7 @@
 Public Class DeletePlan
     Implements ESRI.ArcGIS.SystemUI.ICommand
     Private m_sPlanWSPath As String
+    Private m_pApp As ESRI.ArcGIS.Framework.IApplication
 
     Private ReadOnly Property esriSystemUI_ICommand_Bitmap() As Integer Implements ESRI.ArcGIS.SystemUI.ICommand.Bitmap
         Get
@@ -69,6 +70,7 @@ Public Class DeletePlan
 
         Dim the_frm As New frmOpenPlan
 
+        the_frm.App = m_pApp
         the_frm.FormType = "DELETEPLAN"
         the_frm.Text = "Delete Plan"
 
@@ -100,6 +102,7 @@ Public Class DeletePlan
     End Property
 
     Private Sub esriSystemUI_ICommand_OnCreate(ByVal hook As Object) Implements ESRI.ArcGIS.SystemUI.ICommand.OnCreate
+        m_pApp = hook
     End Sub
 
 #Region "Delete Code"

@@ -172,6 +172,7 @@ Me.txtUnivField.ReadOnly = true
 Me.txtUnivField.RightToLeft = System.Windows.Forms.RightToLeft.No
 Me.txtUnivField.Size = New System.Drawing.Size(121, 20)
 Me.txtUnivField.TabIndex = 28
+Me.fg.AllowUserToAddRows = False
 Me.fg.Location = New System.Drawing.Point(8, 32)
 Me.fg.Name = "fg"
 Me.fg.Size = New System.Drawing.Size(217, 209)

@@ -268,12 +268,13 @@ NormalExit:
 		arrColumns.Add("Field Name")
 		arrColumns.Add("Sum")
 		arrColumns.Add("Percent")
-		' With headers hidden, row 0 carries the column titles and field rows start at row 1.
+		' With headers hidden, row 0 carries the column titles and field rows start at row 1, so
+		' the grid needs one row more than there are fields.
 		fg.ColumnHeadersVisible = False
 		fg.RowHeadersVisible = False
 		fg.ColumnCount = 3
-		fg.RowCount = arrFlds.Count
-		For idx = 0 To arrFlds.Count - 1
+		fg.RowCount = arrFlds.Count + 1
+		For idx = 0 To arrFlds.Count
 			For intColIndex = 0 To 2
 				If idx = 0 Then
 					fg.Rows.Item(idx).Cells.Item(intColIndex).Value = arrColumns.Item(intColIndex)
@@ -643,6 +644,7 @@ NormalExit:
         If m_pFWS Is Nothing Then
 			MsgBox("Error with plan workspace. ", MsgBoxStyle.Information, "Create New Plan")
 			Me.Close()
+			Exit Sub
 		End If
 		' Plan names must be unique within DX_PLAN_DATA.
 		If Utilities.RecordWithNameExists(m_pFWS, "DX_PLAN_DATA", "PLAN_NAME", sPlanName) Then

@@ -136,4 +136,38 @@ Friend Module Fixtures
     If Not ESRI.ArcGIS.Catalog.GxCatalog.ObjectFactories.Any(Function(o) TypeOf o Is garnoVan.GxPlanDBObjectFactory) Then ESRI.ArcGIS.Catalog.GxCatalog.ObjectFactories.Add(New garnoVan.GxPlanDBObjectFactory)
   End Sub
 
+  ' Adds source geography "Tracts" (feature class tracts of NewSourceGeodatabase, key TRACT_ID) and source attribute
+  ' "TractPop" (its table tract_pop) to a plan workspace through the wizard page's Add buttons and the source forms.
+  Public Sub AddSourcesByForms(ByVal sPlanWS As String)
+    Dim sSource As String = NewSourceGeodatabase()
+    Dim f As New garnoVan.frmWizSteps With {.planProps = New esriDistGenPlan.Plan, .App = NewMapApp(), .ArcMapCall = True}
+    f.frmWizSteps_Load()
+    f.txtPlanWorkspace.Text = sPlanWS
+    ' The buttons click only when shown, as on the wizard's window.
+    Dim pHost As New System.Windows.Forms.Form
+    f.panelDS1Or2.Parent = pHost
+    f.panelDS1Or2.Visible = True
+    pHost.Show()
+    Using d As New UiDriver
+      d.OnForm(Of garnoVan.frmSourceGeography)(
+        Sub(g)
+          GxDialog.PendingPaths.Enqueue(sSource & "\tracts")
+          g.cmdLoadSG.PerformClick()
+          g.txtSGName.Text = "Tracts"
+          g.cmdOK.PerformClick()
+        End Sub)
+      d.OnForm(Of garnoVan.frmSourceAttribute)(
+        Sub(g)
+          GxDialog.PendingPaths.Enqueue(sSource & "\tract_pop")
+          g.cmdBrowseSA.PerformClick()
+          g.txtSATableName.Text = "TractPop"
+          g.cmdOK.PerformClick()
+        End Sub)
+      f.cmdSG.PerformClick()
+      f.cmdSA.PerformClick()
+    End Using
+    pHost.Dispose()
+    f.Dispose()
+  End Sub
+
 End Module

@@ -106,4 +106,37 @@ Public Class WizardTests
     Assert.Null(CType(pExt.Plan, esriDistGenPlan.IPlanProperties).PlanName)
   End Sub
 
+  <Fact>
+  Public Sub CreateNewPlan_DialogWithoutWizard_RefusesNames_ThenOKFillsPlanProperties()
+    Dim sPlanWS As String = NewPlanWorkspace()
+    AddSourcesByForms(sPlanWS)
+    SourceTests.Query(sPlanWS, "INSERT INTO DX_PLAN_DATA (PLAN_ID, PLAN_NAME) VALUES (1, 'Taken')")
+    Dim pExt As esriDistGenDx.DxExtension = Nothing
+    Dim cmd As ICommand = NewPlanCommand(sPlanWS, pExt)
+    pExt.UseWizard = False
+    Using d As New UiDriver
+      d.OnForm(Of garnoVan.frmNewPlan)(Sub(f) f.BeginInvoke(New Action(
+        Sub()
+          f.cbxNumDist.Text = "2"
+          f.cmdOK.PerformClick()
+          f.txtPlanName.Text = "Taken"
+          f.cmdOK.PerformClick()
+          f.txtPlanName.Text = "PlanA"
+          f.cmdOK.PerformClick()
+        End Sub)))
+      ' Building the plan after OK is another job's; only the properties OK leaves are read here.
+      Record.Exception(Sub() cmd.OnClick())
+      Assert.Equal({"Please enter a plan name.",
+                    "Plan with the name Taken exists in the plan database. Please enter a different plan name."},
+                   d.Messages.Take(2).Select(Function(m) m.Trim()))
+    End Using
+    Dim p As esriDistGenPlan.IPlanProperties = CType(pExt.Plan, esriDistGenPlan.IPlanProperties)
+    Assert.Equal({"PlanA", sPlanWS, "Tracts", "TractPop", "TRACT_ID", "TRACT_ID", "District"},
+                 {p.PlanName, p.PlanWorkspacePath, p.CensusGeogName, p.CensusAttrName, p.SGKeyFld, p.SAKeyFld, p.DistrictCaption})
+    Assert.Equal({1.0, 2, 1000, 1000, 500}, {CDbl(p.CensusGeogType), p.NumDistricts, p.TotalPop, p.TotalTargetValue, p.IdealPop})
+    ' BLACK is the only (so the last) candidate field of the grid; it must become a plan variable.
+    Assert.Contains("<var name=""BLACK"" dxtype=""SUM""", p.VarSetsXml)
+    Assert.Contains("<var name=""POP_DEV""", p.VarSetsXml)
+  End Sub
+
 End Class

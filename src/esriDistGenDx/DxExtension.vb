@@ -48,6 +48,7 @@ Namespace Global.esriDistGenDx
       Dim sBase As String = sFolder.Substring(nFolderCut + 1)
       If Not sBase.EndsWith(Global.garnoVan.InitMain.g_sDXMSuffix) Then Return False
       Dim sWS As String = sFolder.Substring(0, nFolderCut + 1) & sBase.Substring(0, sBase.Length - Global.garnoVan.InitMain.g_sDXMSuffix.Length) & ".mdb"
+      sWS = sWS.Replace("\"c, IO.Path.DirectorySeparatorChar)
 
       Dim pProps As esriDistGenPlan.IPlanProperties = Plan
       pProps.PlanName = sPlanName

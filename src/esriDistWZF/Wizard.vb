@@ -56,6 +56,8 @@ Namespace Global.esriDistWZF
 
     Public Sub New()
       For Each pButton As Button In {cmdHelp, cmdCancel, cmdBack, cmdNext, cmdFinish}
+        ' Own text colour: FWizard gives the wizard ForeColor Control, which would hide the labels.
+        pButton.ForeColor = Drawing.SystemColors.ControlText
         Controls.Add(pButton)
       Next
       ' Added last, so it lies behind the buttons.
@@ -135,6 +137,17 @@ Namespace Global.esriDistWZF
       LayoutControls()
       If m_pCurrent IsNot Nothing Then m_pCurrent.Resize(m_pPage.Width, m_pPage.Height)
     End Sub
+
+    ' FWizard_Resize sizes the wizard from the form (in twips); the form's font scaling (under Mono Arial 8 measures
+    ' 11 pixels high, not the designer's 14) must not shrink it, or its buttons, again afterwards.
+    Protected Overrides Sub ScaleControl(factor As Drawing.SizeF, specified As BoundsSpecified)
+    End Sub
+
+    Protected Overrides ReadOnly Property ScaleChildren As Boolean
+      Get
+        Return False
+      End Get
+    End Property
 
     Protected Overrides Sub OnHandleDestroyed(e As EventArgs)
       ReleaseControl()
