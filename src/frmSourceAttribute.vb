@@ -368,7 +368,7 @@ Friend Class frmSourceAttribute
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
         'Store the property values
         PopulateSAFormProps()
-        Me.Visible = False
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         ' m_bCancelled is set only here; closing the form another way leaves FormCancelled False.
         m_bCancelled = True
 

@@ -343,6 +343,8 @@ Partial Class frmSourceGeography
 		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
 		Me.BackColor = System.Drawing.SystemColors.Control
 		Me.CancelButton = Me.cmdCancel
+		' Cancel closes the form from its Click handler, after the form properties are saved.
+		Me.cmdCancel.DialogResult = System.Windows.Forms.DialogResult.None
 		Me.ClientSize = New System.Drawing.Size(369, 422)
 		Me.Controls.Add(Me.chxSingleDataSource)
 		Me.Controls.Add(Me.Frame3)

@@ -251,7 +251,7 @@ ErrorHandler:
     ''' </summary>
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
         PopulateSGFormProps()
-        Me.Visible = False
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         m_bCancelled = True
     End Sub
 	

@@ -83,17 +83,17 @@ Public Class PlanTests
       Dim sXml As String = Path.Combine(Path.GetDirectoryName(sWS), "plans_dxm", "PlanA.xml")
       Assert.Equal({"1|PlanA|1|DX_VARS_SG_1|2|" & File.ReadAllText(sXml)}, Query(sWS, "SELECT PLAN_ID, PLAN_NAME, SG_NAME_ID, DX_VAR_TAB, NUMBER_DIST, CAST(PLAN_XML AS TEXT) FROM DX_PLAN_DATA"))
 
-      ' The statistics view sums the units per district once units are assigned.
+      ' The statistics view sums the units per district once units are assigned; Jet divides in floating point.
       Query(sWS, "UPDATE DX_PLAN_1 SET DIST_ID = 1 + (TRACT_ID > 1), DIST_NAME = 'D' || (1 + (TRACT_ID > 1))")
       Dim pView As ITable = CType(CType(pApp.FindExtensionByName("Generic Districting Extension"), esriDistGenDx.IDxExtension).Workspace, IFeatureWorkspace).OpenTable("DX_STATS_CURR_1")
       Dim aSums As New List(Of String)
       Dim pCursor As ICursor = pView.Search(Nothing, False)
       Dim pRow As IRow = pCursor.NextRow()
       Do While pRow IsNot Nothing
-        aSums.Add(pRow.Value(pView.FindField("DIST_ID")) & ":" & pRow.Value(pView.FindField("District")) & ":" & pRow.Value(pView.FindField("POP")) & ":" & pRow.Value(pView.FindField("VAP")))
+        aSums.Add(pRow.Value(pView.FindField("DIST_ID")) & ":" & pRow.Value(pView.FindField("District")) & ":" & pRow.Value(pView.FindField("POP")) & ":" & pRow.Value(pView.FindField("VAP")) & ":" & pRow.Value(pView.FindField("VAP_DVP")))
         pRow = pCursor.NextRow()
       Loop
-      Assert.Equal({"1:D1:100:50", "2:D2:900:450"}, aSums)
+      Assert.Equal({"1:D1:100:50:-80", "2:D2:900:450:80"}, aSums)
 
       ' The map: the plan layer with the district renderer over the source layer joined to the plan table.
       Dim pMap As IMap = pApp.MxDocument.FocusMap

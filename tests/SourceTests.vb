@@ -96,7 +96,7 @@ Public Class SourceTests
   End Sub
 
   <Fact>
-  Public Sub SourceForms_RefuseEmptyNameAndMissingKeyField()
+  Public Sub SourceForms_RefuseEmptyNameAndMissingKeyField_CancelQuietly()
     Dim sPlanWS As String = NewPlanWorkspace()
     Dim f = NewStepsForm(sPlanWS)
     Using d As New UiDriver
@@ -104,13 +104,13 @@ Public Class SourceTests
       d.OnForm(Of garnoVan.frmSourceGeography)(Sub(g) g.BeginInvoke(New Action(
         Sub()
           g.cmdOK.PerformClick()
-          g.Close()
+          g.cmdCancel.PerformClick()
         End Sub)))
       d.OnForm(Of garnoVan.frmSourceAttribute)(Sub(g) g.BeginInvoke(New Action(
         Sub()
           g.txtSATableName.Text = "TractPop"
           g.cmdOK.PerformClick()
-          g.Close()
+          g.cmdCancel.PerformClick()
         End Sub)))
       f.cmdSG.PerformClick()
       f.cmdSA.PerformClick()

@@ -1,6 +1,6 @@
 ' Stands in for the Jet OLE DB provider (System.Data.OleDb with Microsoft.Jet.OLEDB.4.0): the
-' command runs its SQL text unchanged on the connection's SQLite database, binding the ?
-' placeholders by position.
+' command runs its SQL text on the connection's SQLite database, binding the ? placeholders by
+' position. Jet divides in floating point, so '/' outside quotes is run as '*1.0/'.
 Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
@@ -29,7 +29,11 @@ Namespace Global.System.Data.OleDb
 
         ' Parameters are added without names, so SQLite binds them to the ? placeholders in order.
         Friend Function CreateSqliteCommand() As SqliteCommand
-            Dim pCmd As New SqliteCommand(m_sCommandText, m_pConnection.Sqlite)
+            Dim aParts As String() = m_sCommandText.Split("'"c)
+            For i As Integer = 0 To aParts.Length - 1 Step 2
+                aParts(i) = aParts(i).Replace("/", "*1.0/")
+            Next
+            Dim pCmd As New SqliteCommand(String.Join("'", aParts), m_pConnection.Sqlite)
             For Each oValue As Object In m_pParameters.Values
                 Dim pParam As New SqliteParameter()
                 pParam.Value = oValue
