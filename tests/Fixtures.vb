@@ -149,25 +149,30 @@ Friend Module Fixtures
     f.panelDS1Or2.Visible = True
     pHost.Show()
     Using d As New UiDriver
-      d.OnForm(Of garnoVan.frmSourceGeography)(
-        Sub(g)
-          GxDialog.PendingPaths.Enqueue(sSource & "\tracts")
-          g.cmdLoadSG.PerformClick()
-          g.txtSGName.Text = "Tracts"
-          g.cmdOK.PerformClick()
-        End Sub)
-      d.OnForm(Of garnoVan.frmSourceAttribute)(
-        Sub(g)
-          GxDialog.PendingPaths.Enqueue(sSource & "\tract_pop")
-          g.cmdBrowseSA.PerformClick()
-          g.txtSATableName.Text = "TractPop"
-          g.cmdOK.PerformClick()
-        End Sub)
+      DriveSourceForms(d, sSource)
       f.cmdSG.PerformClick()
       f.cmdSA.PerformClick()
     End Using
     pHost.Dispose()
     f.Dispose()
+  End Sub
+
+  ' Has the driver fill the two source forms when they show: "Tracts" from sSource's tracts, "TractPop" from its tract_pop.
+  Public Sub DriveSourceForms(ByVal d As UiDriver, ByVal sSource As String)
+    d.OnForm(Of garnoVan.frmSourceGeography)(
+      Sub(g)
+        GxDialog.PendingPaths.Enqueue(sSource & "\tracts")
+        g.cmdLoadSG.PerformClick()
+        g.txtSGName.Text = "Tracts"
+        g.cmdOK.PerformClick()
+      End Sub)
+    d.OnForm(Of garnoVan.frmSourceAttribute)(
+      Sub(g)
+        GxDialog.PendingPaths.Enqueue(sSource & "\tract_pop")
+        g.cmdBrowseSA.PerformClick()
+        g.txtSATableName.Text = "TractPop"
+        g.cmdOK.PerformClick()
+      End Sub)
   End Sub
 
 End Module

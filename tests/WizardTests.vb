@@ -33,20 +33,7 @@ Public Class WizardTests
     Dim cmd As ICommand = NewPlanCommand(sPlanWS, pExt)
     Dim aPages As New List(Of String)
     Using d As New UiDriver
-      d.OnForm(Of garnoVan.frmSourceGeography)(
-        Sub(g)
-          GxDialog.PendingPaths.Enqueue(sSource & "\tracts")
-          g.cmdLoadSG.PerformClick()
-          g.txtSGName.Text = "Tracts"
-          g.cmdOK.PerformClick()
-        End Sub)
-      d.OnForm(Of garnoVan.frmSourceAttribute)(
-        Sub(g)
-          GxDialog.PendingPaths.Enqueue(sSource & "\tract_pop")
-          g.cmdBrowseSA.PerformClick()
-          g.txtSATableName.Text = "TractPop"
-          g.cmdOK.PerformClick()
-        End Sub)
+      DriveSourceForms(d, sSource)
       OnWizard(d,
         Sub(w, wz)
           aPages.Add(wz.CurrentStep.Control.Name)
