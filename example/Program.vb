@@ -1,8 +1,10 @@
 ' The example host program: does the host's part and no more.
-'   Host.exe ArcMap <CommandClass> [file] [name inside file]
+'   Host.exe [--no-wizard] ArcMap <CommandClass> [file] [name inside file]
+'   Host.exe ArcMap PlanGeographyUtil <plan .mxd>
 '   Host.exe ArcCatalog <CommandClass> <plan .mdb> [plan name]
-' It makes the stand-in application, loads the project's extensions, (ArcCatalog) selects the catalog item, creates
-' garnoVan.<CommandClass>, calls OnCreate(app), prints Enabled, calls OnClick and prints what the host would show.
+' It makes the stand-in application, loads the project's extensions, (ArcCatalog) selects the catalog item and prints
+' its context menu and metadata, creates garnoVan.<CommandClass>, calls OnCreate(app), prints Enabled, calls OnClick
+' and prints what the host would show. --no-wizard turns the districting extension's "use wizard" option off.
 Imports System.Reflection
 Imports ESRI.ArcGIS.esriSystem
 Imports ESRI.ArcGIS.Framework
@@ -11,14 +13,18 @@ Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.Catalog
 Imports ESRI.ArcGIS.CatalogUI
 Imports ESRI.ArcGIS.Geodatabase
+Imports ESRI.ArcGIS.Geometry
 Imports ESRI.ArcGIS.SystemUI
 
 Public Module Program
-  Private Const Usage As String = "usage: Host.exe ArcMap <CommandClass> [file] [name inside file]" & vbLf &
+  Private Const Usage As String = "usage: Host.exe [--no-wizard] ArcMap <CommandClass> [file] [name inside file]" & vbLf &
+                                  "       Host.exe ArcMap PlanGeographyUtil <plan .mxd>" & vbLf &
                                   "       Host.exe ArcCatalog <CommandClass> <plan .mdb> [plan name]"
 
   <STAThread>
   Public Function Main(args As String()) As Integer
+    Dim useWizard As Boolean = args.Length = 0 OrElse args(0) <> "--no-wizard"
+    If Not useWizard Then args = args.Skip(1).ToArray()
     If args.Length < 2 Then
       Console.Error.WriteLine(Usage)
       Return 2
@@ -29,7 +35,8 @@ Public Module Program
     Dim app As HostApplication
     Select Case args(0).ToLowerInvariant()
       Case "arcmap"
-        app = StartArcMap(args)
+        app = StartArcMap(args, useWizard)
+        If String.Equals(args(1), "PlanGeographyUtil", StringComparison.OrdinalIgnoreCase) Then Return RunPlanGeographyUtil(CType(app, MxApplication))
       Case "arccatalog"
         If args.Length < 3 Then
           Console.Error.WriteLine(Usage)
@@ -74,13 +81,16 @@ Public Module Program
 
   ' ArcMap with the districting extension. A map document (.mxd) given as the file is opened; any other file is
   ' what the next browse dialogs choose: first the file, then "<file>\<name inside file>".
-  Private Function StartArcMap(args As String()) As HostApplication
+  Private Function StartArcMap(args As String(), useWizard As Boolean) As HostApplication
     Dim app As New MxApplication
-    app.LoadExtension(New esriDistGenDx.DxExtension)
+    Dim ext As New esriDistGenDx.DxExtension With {.UseWizard = useWizard}
+    app.LoadExtension(ext)
     If args.Length >= 3 Then
       Dim file As String = args(2)
       If String.Equals(IO.Path.GetExtension(file), ".mxd", StringComparison.OrdinalIgnoreCase) Then
         app.OpenDocument(file)
+        ' The document-opened event: the districting extension loads the plan a plan document is for.
+        ext.OpenPlanDocument()
       Else
         GxDialog.PendingPaths.Enqueue(file)
       End If
@@ -102,7 +112,55 @@ Public Module Program
       Return Nothing
     End If
     app.SelectObject(item)
+    PrintContextMenu(garnoVan, item)
     Return app
+  End Function
+
+  ' The catalog's part on a right-click: the menu class whose GUID the node names, and each item's command, found by
+  ' the GUID in the item's ID. For a plan node, also the metadata the catalog's metadata view reads.
+  Private Sub PrintContextMenu(garnoVan As Assembly, node As IGxObject)
+    Dim menuId As Object = CType(node, IGxObjectUI).ContextMenu.Value
+    Dim menu As IMenuDef = CType(Activator.CreateInstance(ClassOf(garnoVan, menuId)), IMenuDef)
+    Console.WriteLine("Context menu: " & menu.Caption)
+    For pos As Integer = 0 To menu.ItemCount - 1
+      Dim itemDef As New ItemDef
+      menu.GetItemInfo(pos, itemDef)
+      Dim cmdType As Type = ClassOf(garnoVan, itemDef.ID)
+      Console.WriteLine("  item: " & CType(Activator.CreateInstance(cmdType), ICommand).Caption & " (" & cmdType.Name & ")")
+    Next
+    If Not TypeOf node Is IMetadata Then Exit Sub
+    Dim metadata As IPropertySet = CType(node, IMetadata).Metadata
+    For Each name As String In {"PlanName", "NumDistricts", "DistrictCaption", "DateCreated"}
+      Console.WriteLine("  metadata " & name & ": " & CStr(metadata.GetProperty(name)))
+    Next
+  End Sub
+
+  Private Function ClassOf(garnoVan As Assembly, id As Object) As Type
+    Dim guid As New Guid(CStr(id))
+    Return garnoVan.GetTypes().First(Function(t) t.IsClass AndAlso t.GUID = guid)
+  End Function
+
+  ' The README's call, made by a caller in the map application on the plan the opened document loaded; then each
+  ' feature of the plan geography with its shape's extent and area.
+  Private Function RunPlanGeographyUtil(app As MxApplication) As Integer
+    Dim pDx As esriDistGenDx.IDxExtension = app.FindExtensionByName("Generic Districting Extension")
+    Dim pPlan As esriDistGenPlan.IPlanProperties = CType(pDx.Plan, esriDistGenPlan.IPlanProperties)
+    Dim pUtil As New Global.garnoVan.PlanGeographyUtil
+    pUtil.App = app
+    pUtil.PopulatePlanGeog(pPlan, False, False)
+    Console.WriteLine("Caption: " & app.Caption)
+    Dim ws As IFeatureWorkspace = CType(New ESRI.ArcGIS.DataSourcesGDB.AccessWorkspaceFactory().OpenFromFile(pPlan.PlanWorkspacePath, 0), IFeatureWorkspace)
+    Dim fc As IFeatureClass = ws.OpenFeatureClass(pPlan.PlanGeogTable)
+    Dim cursor As IFeatureCursor = fc.Search(Nothing, False)
+    Dim f As IFeature = cursor.NextFeature()
+    Do While f IsNot Nothing
+      Dim e As IEnvelope = f.Extent
+      Console.WriteLine(String.Format(Globalization.CultureInfo.InvariantCulture, "  DIST_ID {0} {1}: extent {2} {3} {4} {5}, area {6}",
+        f.Value(fc.FindField("DIST_ID")), f.Value(fc.FindField("DIST_NAME")), e.XMin, e.YMin, e.XMax, e.YMax, CType(f.Shape, IArea).Area))
+      f = cursor.NextFeature()
+    Loop
+    app.Shutdown()
+    Return 0
   End Function
 
   Private Function Source(ds As Object) As String

@@ -239,7 +239,7 @@ End Class
 ''' <summary>
 ''' Catalog command that exports the plan selected in the catalog tree.
 ''' </summary>
-<ProgId("GXExportPlan_NET.GXExportPlan")> Public Class GXExportPlan
+<ProgId("GXExportPlan_NET.GXExportPlan"), Guid("1e4f7bcc-6c80-3d20-be0a-7a55ad7c7088")> Public Class GXExportPlan
     Implements ESRI.ArcGIS.SystemUI.ICommand
 
     Private m_pApp As ESRI.ArcGIS.Framework.IApplication

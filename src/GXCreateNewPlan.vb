@@ -4,7 +4,7 @@ Imports ESRI.ArcGIS.catalog
 ''' Catalog command that runs the new-plan wizard on the selected plan database and adds the
 ''' resulting plan as a child node.
 ''' </summary>
-<ProgId("GXCreateNewPlan_NET.GXCreateNewPlan")> Public Class GXCreateNewPlan
+<ProgId("GXCreateNewPlan_NET.GXCreateNewPlan"), Guid("871a0908-3f8e-3f41-a600-768185a25e93")> Public Class GXCreateNewPlan
     Implements ESRI.ArcGIS.SystemUI.ICommand
 
     Private m_pApp As ESRI.ArcGIS.Framework.IApplication

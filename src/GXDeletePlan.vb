@@ -7,7 +7,7 @@ Imports esriDistGenDBM
 ''' Catalog command that deletes one plan: its database objects, its catalog node, and its .xml and
 ''' .mxd files.
 ''' </summary>
-<ProgId("GXDeletePlan_NET.GXDeletePlan")> Public Class GXDeletePlan
+<ProgId("GXDeletePlan_NET.GXDeletePlan"), Guid("a6241e4e-08de-3023-aa42-0d309056eef7")> Public Class GXDeletePlan
     Implements ESRI.ArcGIS.SystemUI.ICommand
     Private m_pApp As ESRI.ArcGIS.Framework.IApplication
     Private m_pBitmap As Drawing.Bitmap

@@ -6,7 +6,7 @@ Imports System.IO
 ''' Catalog command that deletes a whole plan database: its catalog node, the database file and its
 ''' DXM folder.
 ''' </summary>
-<ProgId("GXDeletePlanWorkspace_NET.GXDeletePlanWorkspace")> Public Class GXDeletePlanWorkspace
+<ProgId("GXDeletePlanWorkspace_NET.GXDeletePlanWorkspace"), Guid("6f894725-5e56-335e-86aa-50b6da4f5a21")> Public Class GXDeletePlanWorkspace
     Implements ESRI.ArcGIS.SystemUI.ICommand
     Private m_pApp As ESRI.ArcGIS.Framework.IApplication
     Private m_pBitmap As Drawing.Bitmap

@@ -17,7 +17,7 @@ Imports esriDistGenDBM
 ''' ArcCatalog command that opens the plan selected under a plan database. It checks that the
 ''' selected item's parent is a GxPlanDBObject, and OnClick relies on that check.
 ''' </summary>
-<ProgId("GXOpenPlan_NET.GXOpenPlan")> _
+<ProgId("GXOpenPlan_NET.GXOpenPlan"), Guid("e2a1d13f-3bc5-3157-a895-f3b0d7cc0adf")> _
 Public Class GXOpenPlan
     Implements ICommand
 

@@ -81,4 +81,30 @@ Public Class CatalogTests
     Assert.Contains(pNode, CType(pApp.Catalog, GxCatalog).Deleted)
   End Sub
 
+  ' The class a catalog GUID (a node's menu, a menu item's command) names, as the host resolves it.
+  Private Shared Function ClassOf(ByVal oGuid As Object) As Type
+    Return GetType(garnoVan.GxPlanDBObject).Assembly.GetTypes().Single(Function(t) t.IsClass AndAlso t.GUID = New Guid(CStr(oGuid)))
+  End Function
+
+  <Fact>
+  Public Sub ContextMenus_NameTheirCommands_PlanMetadataComesFromThePlanXml()
+    Dim pApp As GxApplication = CatalogAppWithFactory()
+    Dim sMdb As String = NewPlanWorkspace("county")
+    AddPlanRow(sMdb, 5, "North")
+    File.WriteAllText(Path.Combine(garnoVan.Utilities.GetDXMFolder(sMdb), "North.xml"), "<plan><PlanName>North</PlanName><NumDistricts>4</NumDistricts></plan>")
+    Dim aMenus As New List(Of String)
+    For Each pNode As IGxObject In {pApp.GetObjectFromPath(sMdb), pApp.GetObjectFromPath(sMdb & "\North")}
+      Dim pMenu As IMenuDef = Activator.CreateInstance(ClassOf(CType(pNode, IGxObjectUI).ContextMenu.Value))
+      For i As Integer = 0 To pMenu.ItemCount - 1
+        Dim pItem As New ItemDef
+        pMenu.GetItemInfo(i, pItem)
+        aMenus.Add(pMenu.Caption & ": " & ClassOf(pItem.ID).Name)
+      Next
+    Next
+    Assert.Equal({"Districting Plan Database: GXCreateNewPlan", "Districting Plan Database: GXDeletePlanWorkspace",
+                  "Districting Plan: GXOpenPlan", "Districting Plan: GXDeletePlan", "Districting Plan: GXExportPlan"}, aMenus)
+    Dim pMetadata As ESRI.ArcGIS.esriSystem.IPropertySet = CType(pApp.GetObjectFromPath(sMdb & "\North"), ESRI.ArcGIS.Geodatabase.IMetadata).Metadata
+    Assert.Equal({"North", "4"}, {pMetadata.GetProperty("PlanName"), pMetadata.GetProperty("NumDistricts")})
+  End Sub
+
 End Class

@@ -39,7 +39,7 @@ Namespace Global.esriDistGenDx
 
     ' The open document is a plan's (<plan workspace base><dxm suffix>\<plan>.mxd beside <plan>.xml): loads that plan
     ' into the document's map in place of what it held, as Open Plan does. False when it is no plan document.
-    Friend Function OpenPlanDocument() As Boolean
+    Public Function OpenPlanDocument() As Boolean
       Dim sDoc As String = m_pApp.Templates.Item(m_pApp.Templates.Count - 1)
       Dim nCut As Integer = sDoc.LastIndexOfAny({"\"c, "/"c})
       Dim sFolder As String = sDoc.Substring(0, nCut)

@@ -1,5 +1,8 @@
 ' Stand-in for the host's ArcObjects library ESRI.ArcGIS.Geometry: interfaces and enums the project uses.
 Namespace Global.ESRI.ArcGIS.Geometry
+  Public Interface IArea
+    ReadOnly Property Area As Double
+  End Interface
   Public Interface IEnumGeometry
   End Interface
   Public Interface IEnvelope

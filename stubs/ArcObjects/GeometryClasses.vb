@@ -89,8 +89,13 @@ Namespace Global.ESRI.ArcGIS.Geometry
 
   ' The one geometry class: a polygon (or any NTS geometry read from a shape field).
   Public Class Polygon
-    Implements IPolygon, IGeometry, ITopologicalOperator, IZAware, IMAware, IGeometryCollection
+    Implements IPolygon, IGeometry, ITopologicalOperator, IZAware, IMAware, IGeometryCollection, IArea
     Friend Geom As NTS.Geometry = GeomUtil.Factory.CreatePolygon()
+    Public ReadOnly Property Area As Double Implements IArea.Area
+      Get
+        Return Geom.Area
+      End Get
+    End Property
     Public Property SpatialReference As ISpatialReference Implements IGeometry.SpatialReference
     Public Property ZAware As Boolean Implements IZAware.ZAware
     Public Property MAware As Boolean Implements IMAware.MAware
