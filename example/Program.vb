@@ -141,7 +141,7 @@ Public Module Program
   End Function
 
   ' The README's call, made by a caller in the map application on the plan the opened document loaded; then each
-  ' feature of the plan geography with its shape's extent and area.
+  ' feature of the plan geography layer with its shape's extent and area.
   Private Function RunPlanGeographyUtil(app As MxApplication) As Integer
     Dim pDx As esriDistGenDx.IDxExtension = app.FindExtensionByName("Generic Districting Extension")
     Dim pPlan As esriDistGenPlan.IPlanProperties = CType(pDx.Plan, esriDistGenPlan.IPlanProperties)
@@ -149,8 +149,12 @@ Public Module Program
     pUtil.App = app
     pUtil.PopulatePlanGeog(pPlan, False, False)
     Console.WriteLine("Caption: " & app.Caption)
-    Dim ws As IFeatureWorkspace = CType(New ESRI.ArcGIS.DataSourcesGDB.AccessWorkspaceFactory().OpenFromFile(pPlan.PlanWorkspacePath, 0), IFeatureWorkspace)
-    Dim fc As IFeatureClass = ws.OpenFeatureClass(pPlan.PlanGeogTable)
+    Dim map As IMap = CType(app.Document, IMxDocument).FocusMap
+    Dim fc As IFeatureClass = Nothing
+    For i As Integer = 0 To map.LayerCount - 1
+      Dim fl As IFeatureLayer = TryCast(map.Layer(i), IFeatureLayer)
+      If fl IsNot Nothing AndAlso String.Equals(CType(fl.FeatureClass, IDataset).Name, pPlan.PlanGeogTable, StringComparison.OrdinalIgnoreCase) Then fc = fl.FeatureClass
+    Next
     Dim cursor As IFeatureCursor = fc.Search(Nothing, False)
     Dim f As IFeature = cursor.NextFeature()
     Do While f IsNot Nothing
