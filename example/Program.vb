@@ -29,6 +29,8 @@ Public Module Program
       Console.Error.WriteLine(Usage)
       Return 2
     End If
+    ' The catalog and the file dialogs hand out full paths.
+    If args.Length >= 3 Then args(2) = IO.Path.GetFullPath(args(2))
     Dim garnoVan As Assembly = GetType(Global.garnoVan.GxPlanDBFilter).Assembly
     ' The catalog (tree and browse dialogs, in both applications) turns plan databases into the project's objects.
     GxCatalog.ObjectFactories.Add(New Global.garnoVan.GxPlanDBObjectFactory)
@@ -117,7 +119,7 @@ Public Module Program
   End Function
 
   ' The catalog's part on a right-click: the menu class whose GUID the node names, and each item's command, found by
-  ' the GUID in the item's ID. For a plan node, also the metadata the catalog's metadata view reads.
+  ' the GUID in the item's ID. For a plan node, also the metadata the catalog's metadata view reads, when it can.
   Private Sub PrintContextMenu(garnoVan As Assembly, node As IGxObject)
     Dim menuId As Object = CType(node, IGxObjectUI).ContextMenu.Value
     Dim menu As IMenuDef = CType(Activator.CreateInstance(ClassOf(garnoVan, menuId)), IMenuDef)
@@ -129,7 +131,14 @@ Public Module Program
       Console.WriteLine("  item: " & CType(Activator.CreateInstance(cmdType), ICommand).Caption & " (" & cmdType.Name & ")")
     Next
     If Not TypeOf node Is IMetadata Then Exit Sub
-    Dim metadata As IPropertySet = CType(node, IMetadata).Metadata
+    ' As a catalog does, the metadata is shown when it can be read; the commands run either way.
+    Dim metadata As IPropertySet
+    Try
+      metadata = CType(node, IMetadata).Metadata
+    Catch ex As Exception
+      Console.WriteLine("  metadata could not be read: " & ex.Message)
+      Exit Sub
+    End Try
     For Each name As String In {"PlanName", "NumDistricts", "DistrictCaption", "DateCreated"}
       Console.WriteLine("  metadata " & name & ": " & CStr(metadata.GetProperty(name)))
     Next
