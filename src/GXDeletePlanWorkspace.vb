@@ -10,6 +10,7 @@ Imports System.IO
     Implements ESRI.ArcGIS.SystemUI.ICommand
     Private m_pApp As ESRI.ArcGIS.Framework.IApplication
     Private m_pBitmap As Drawing.Bitmap
+    Private m_hBitmap As Integer
 
     ' constant strings -- names of files usd in this class
     Private Const c_sModuleFileName As String = "C:\Prjs\SeltaBex\Source\PlanFactory\GXDeletePlanWorkspace.cls"
@@ -17,6 +18,8 @@ Imports System.IO
     Private Sub Class_Initialize_Renamed()
         m_pBitmap = My.Resources.bmp101
         m_pBitmap.MakeTransparent(m_pBitmap.GetPixel(0, 0))
+        ' One bitmap handle, made once and handed out on every read of Bitmap.
+        m_hBitmap = m_pBitmap.GetHbitmap.ToInt32
     End Sub
 
     Public Sub New()
@@ -31,7 +34,7 @@ Imports System.IO
 
     Private ReadOnly Property ICommand_Bitmap() As Integer Implements ESRI.ArcGIS.SystemUI.ICommand.Bitmap
         Get
-            ICommand_Bitmap = m_pBitmap.GetHbitmap.ToInt32
+            ICommand_Bitmap = m_hBitmap
         End Get
     End Property
 

@@ -24,10 +24,13 @@ Public Class GXOpenPlan
     Private Const c_sModuleFileName As String = "C:\prjs\AIDistricting\Source90\PlanFactory\GXOpenPlan.cls"
     Private m_pApp As IApplication
     Private m_pBitmap As Bitmap
+    Private m_hBitmap As Integer
 
     Private Sub Class_Initialize_Renamed()
         'create the bitmap
         m_pBitmap = My.Resources.bmp102
+        ' One bitmap handle, made once and handed out on every read of Bitmap.
+        m_hBitmap = m_pBitmap.GetHbitmap.ToInt32
     End Sub
 
     Public Sub New()
@@ -37,7 +40,7 @@ Public Class GXOpenPlan
 
     Private ReadOnly Property ICommand_Bitmap() As Integer Implements ICommand.Bitmap
         Get
-            Return m_pBitmap.GetHbitmap.ToInt32
+            Return m_hBitmap
         End Get
     End Property
 

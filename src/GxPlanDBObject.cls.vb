@@ -48,6 +48,11 @@ Public Class GxPlanDBObject
 
     Private m_large_bitmap As Bitmap
 
+    ' One bitmap handle for each image, made once in the constructor and handed out on every read.
+    Private m_hSmallBitmap As Integer
+
+    Private m_hLargeBitmap As Integer
+
 
 #End Region
 
@@ -200,9 +205,9 @@ Public Class GxPlanDBObject
         Get
 
 
-            ' Each call creates a new HBITMAP from the shared bitmap. ToInt32 assumes the handle
-            ' value fits in 32 bits. The selected image reuses the unselected one.
-            IGxObjectUI_LargeImage = m_large_bitmap.GetHbitmap.ToInt32
+            ' The handle made once in the constructor. ToInt32 assumes the handle value fits in 32
+            ' bits. The selected image reuses the unselected one.
+            IGxObjectUI_LargeImage = m_hLargeBitmap
         End Get
     End Property
 
@@ -210,7 +215,7 @@ Public Class GxPlanDBObject
         Get
 
 
-            IGxObjectUI_LargeSelectedImage = m_large_bitmap.GetHbitmap.ToInt32
+            IGxObjectUI_LargeSelectedImage = m_hLargeBitmap
         End Get
     End Property
 
@@ -223,13 +228,13 @@ Public Class GxPlanDBObject
     Private ReadOnly Property IGxObjectUI_SmallImage() As Integer Implements IGxObjectUI.SmallImage
         Get
 
-            IGxObjectUI_SmallImage = m_small_bitmap.GetHbitmap.ToInt32
+            IGxObjectUI_SmallImage = m_hSmallBitmap
         End Get
     End Property
 
     Private ReadOnly Property IGxObjectUI_SmallSelectedImage() As Integer Implements IGxObjectUI.SmallSelectedImage
         Get
-            IGxObjectUI_SmallSelectedImage = m_small_bitmap.GetHbitmap.ToInt32
+            IGxObjectUI_SmallSelectedImage = m_hSmallBitmap
         End Get
     End Property
 
@@ -286,7 +291,7 @@ Public Class GxPlanDBObject
         m_pCatalog = Nothing
     End Sub
 
-    Private Function IGxObject_IsEqual(ByVal other As ESRI.ArcGIS.Catalog.IGxObject) As Boolean
+    Private Function IGxObject_IsEqual(ByVal other As ESRI.ArcGIS.Catalog.IGxObject) As Boolean Implements ESRI.ArcGIS.Catalog.IGxObject.IsEqual
         ' This function is not required if the container doing the enumeration of the
         ' GxObjects,is smart enough to determine that an object with the same name
         ' already exists.
@@ -404,6 +409,8 @@ Public Class GxPlanDBObject
     ''' cache is Nothing, so rows are not doubled.
     ''' </summary>
     Private Function LoadChildren() As IGxObjectArray
+        'let's create the search cursor
+        Dim pCursor As ICursor
 
         Try
             'initialize the array
@@ -423,8 +430,6 @@ Public Class GxPlanDBObject
             Dim pPropSet As IPropertySet
             Dim pName As IName
             Dim pTable As ITable
-            'let's create the search cursor
-            Dim pCursor As ICursor
             Dim pRow As IRow
             Dim sPlanGeogName As String
             Dim lPlanID As Integer
@@ -493,6 +498,9 @@ Public Class GxPlanDBObject
             ' The cache is assigned only after the loop, so an error leaves it as it was and the
             ' function returns Nothing.
             MsgBox(ex.Message)
+            If Not pCursor Is Nothing Then
+                If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+            End If
 
         End Try
     End Function
@@ -544,6 +552,8 @@ Public Class GxPlanDBObject
         ' the icon also becomes transparent.
         m_small_bitmap.MakeTransparent(m_small_bitmap.GetPixel(0, 0))
         m_large_bitmap.MakeTransparent(m_large_bitmap.GetPixel(0, 0))
+        m_hSmallBitmap = m_small_bitmap.GetHbitmap.ToInt32
+        m_hLargeBitmap = m_large_bitmap.GetHbitmap.ToInt32
 
     End Sub
 

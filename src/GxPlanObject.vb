@@ -33,6 +33,9 @@ Public Class GxPlanObject
     Private frmResources As New frmResources
     Private m_small_bitmap As Bitmap
     Private m_large_bitmap As Bitmap
+    ' One bitmap handle for each image, made once in the constructor and handed out on every read.
+    Private m_hSmallBitmap As Integer
+    Private m_hLargeBitmap As Integer
 
     ''' <summary>
     ''' Feature class name within the plan database. It is used only when the dataset name is built
@@ -117,7 +120,7 @@ Public Class GxPlanObject
         m_pCatalog = Nothing
     End Sub
 
-    Private Function IGxObject_IsEqual(ByVal other As IGxObject) As Boolean
+    Private Function IGxObject_IsEqual(ByVal other As IGxObject) As Boolean Implements IGxObject.IsEqual
     End Function
 
     Private ReadOnly Property IGxObject_IsValid() As Boolean Implements IGxObject.IsValid
@@ -162,13 +165,13 @@ Public Class GxPlanObject
 
     Private ReadOnly Property IGxObjectUI_LargeImage() As Integer Implements ESRI.ArcGIS.Catalog.IGxObjectUI.LargeImage
         Get
-            IGxObjectUI_LargeImage = m_large_bitmap.GetHbitmap.ToInt32
+            IGxObjectUI_LargeImage = m_hLargeBitmap
         End Get
     End Property
 
     Private ReadOnly Property IGxObjectUI_LargeSelectedImage() As Integer Implements ESRI.ArcGIS.Catalog.IGxObjectUI.LargeSelectedImage
         Get
-            IGxObjectUI_LargeSelectedImage = m_large_bitmap.GetHbitmap.ToInt32
+            IGxObjectUI_LargeSelectedImage = m_hLargeBitmap
         End Get
     End Property
 
@@ -180,13 +183,13 @@ Public Class GxPlanObject
 
     Private ReadOnly Property IGxObjectUI_SmallImage() As Integer Implements ESRI.ArcGIS.Catalog.IGxObjectUI.SmallImage
         Get
-            IGxObjectUI_SmallImage = m_small_bitmap.GetHbitmap.ToInt32
+            IGxObjectUI_SmallImage = m_hSmallBitmap
         End Get
     End Property
 
     Private ReadOnly Property IGxObjectUI_SmallSelectedImage() As Integer Implements ESRI.ArcGIS.Catalog.IGxObjectUI.SmallSelectedImage
         Get
-            IGxObjectUI_SmallSelectedImage = m_small_bitmap.GetHbitmap.ToInt32
+            IGxObjectUI_SmallSelectedImage = m_hSmallBitmap
         End Get
     End Property
 
@@ -278,5 +281,7 @@ Public Class GxPlanObject
         m_large_bitmap = frmResources.picPlanObjectLarge.Image
         m_small_bitmap.MakeTransparent(m_small_bitmap.GetPixel(0, 0))
         m_large_bitmap.MakeTransparent(m_large_bitmap.GetPixel(0, 0))
+        m_hSmallBitmap = m_small_bitmap.GetHbitmap.ToInt32
+        m_hLargeBitmap = m_large_bitmap.GetHbitmap.ToInt32
     End Sub
 End Class

@@ -36,6 +36,11 @@ Public Class CatalogTests
     Dim pNode As IGxObject = pApp.GetObjectFromPath(sMdb)
     Assert.Equal("county.mdb", pNode.Name)
     Assert.Equal(sMdb, CType(pNode, garnoVan.GxPlanDBObject).CurrentPath)
+    ' As after Create New Plan on a database never expanded: the new plan's row is in the table and its node is added.
+    Dim pNew As New garnoVan.GxPlanObject
+    pNew.name = "South"
+    pNew.PlanID = 9
+    CType(pNode, IGxObjectContainer).AddChild(pNew)
 
     Dim aPlans As New List(Of garnoVan.GxPlanObject)
     Dim pChildren As IEnumGxObject = CType(pNode, IGxObjectContainer).Children
@@ -79,6 +84,19 @@ Public Class CatalogTests
     Assert.Null(pNode.Parent)
     Assert.Null(pFolder.Children.Next())
     Assert.Contains(pNode, CType(pApp.Catalog, GxCatalog).Deleted)
+  End Sub
+
+  ' The host reads the nodes' images and the commands' bitmaps on every redraw; each hands out the one handle it made.
+  <Fact>
+  Public Sub ImagesAndBitmaps_EveryReadGivesTheSameHandle()
+    Dim aImages As New List(Of Func(Of Integer))
+    For Each pUI As IGxObjectUI In {CType(New garnoVan.GxPlanDBObject, IGxObjectUI), New garnoVan.GxPlanObject}
+      aImages.AddRange({Function() pUI.SmallImage, Function() pUI.SmallSelectedImage, Function() pUI.LargeImage, Function() pUI.LargeSelectedImage})
+    Next
+    For Each pCmd As ICommand In {CType(New garnoVan.GXDeletePlanWorkspace, ICommand), New garnoVan.GXDeletePlan, New garnoVan.GXOpenPlan}
+      aImages.Add(Function() pCmd.Bitmap)
+    Next
+    Assert.All(aImages, Sub(f) Assert.Equal(f(), f()))
   End Sub
 
   ' The class a catalog GUID (a node's menu, a menu item's command) names, as the host resolves it.

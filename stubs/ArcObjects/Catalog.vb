@@ -8,6 +8,7 @@ Namespace Global.ESRI.ArcGIS.Catalog
     Sub Detach()
     ReadOnly Property FullName() As String
     ReadOnly Property InternalObjectName() As IName
+    Function IsEqual(ByVal other As IGxObject) As Boolean
     ReadOnly Property IsValid() As Boolean
     ReadOnly Property Name() As String
     ReadOnly Property Parent() As IGxObject

@@ -106,6 +106,9 @@ Namespace Global.ESRI.ArcGIS.Catalog
     End Sub
     Public Sub Refresh() Implements IGxObject.Refresh
     End Sub
+    Public Function IsEqual(ByVal other As IGxObject) As Boolean Implements IGxObject.IsEqual
+      Return other Is Me
+    End Function
     Public ReadOnly Property BaseName As String Implements IGxObject.BaseName
       Get
         Return System.IO.Path.GetFileName(m_path)
@@ -250,6 +253,9 @@ Namespace Global.ESRI.ArcGIS.Catalog
     End Sub
     Public Sub Refresh() Implements IGxObject.Refresh
     End Sub
+    Public Function IsEqual(ByVal other As IGxObject) As Boolean Implements IGxObject.IsEqual
+      Return other Is Me
+    End Function
     Public ReadOnly Property BaseName As String Implements IGxObject.BaseName
       Get
         Return m_name.Name
