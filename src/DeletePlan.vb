@@ -142,98 +142,98 @@ Public Class DeletePlan
         oledb_conn.Open()
         Try
 
-            'check the plan
-            'check for the data set by name...
-            '2) delete the plan, plan workspace, stats tables...
+        'check the plan
+        'check for the data set by name...
+        '2) delete the plan, plan workspace, stats tables...
 
-            'check for plan ID
-            the_plan_dset = New System.Data.DataTable
-            ' OLE DB parameters are positional. The ? is bound by order and the name given to
-            ' AddWithValue is not used for matching.
-            the_odba = New System.Data.OleDb.OleDbDataAdapter("select * from DX_PLAN_DATA where PLAN_NAME = ?", oledb_conn)
-            the_odba.SelectCommand.Parameters.AddWithValue("@PLAN_NAME", sPlanName)
-            the_odba.Fill(the_plan_dset)
-            the_dbrows = the_plan_dset.Rows.Count
-            ' Zero or several matching rows leave the_plan_id at 0, which skips every deletion below.
-            If the_dbrows = 1 Then
-                If IsDBNull(the_plan_dset.Rows(0).Item("plan_id")) = False Then
-                    the_plan_id = CInt(the_plan_dset.Rows(0).Item("plan_id"))
-                End If
+        'check for plan ID
+        the_plan_dset = New System.Data.DataTable
+        ' OLE DB parameters are positional. The ? is bound by order and the name given to
+        ' AddWithValue is not used for matching.
+        the_odba = New System.Data.OleDb.OleDbDataAdapter("select * from DX_PLAN_DATA where PLAN_NAME = ?", oledb_conn)
+        the_odba.SelectCommand.Parameters.AddWithValue("@PLAN_NAME", sPlanName)
+        the_odba.Fill(the_plan_dset)
+        the_dbrows = the_plan_dset.Rows.Count
+        ' Zero or several matching rows leave the_plan_id at 0, which skips every deletion below.
+        If the_dbrows = 1 Then
+            If IsDBNull(the_plan_dset.Rows(0).Item("plan_id")) = False Then
+                the_plan_id = CInt(the_plan_dset.Rows(0).Item("plan_id"))
             End If
+        End If
+        the_plan_dset = Nothing
+
+        If the_plan_id > 0 Then
+            ' Object names are the prefix plus the id. For example, plan_id 12 gives
+            ' DX_STATS_ASGN_12, DX_PLAN_12 and DX_PLANGEOG_12.
+            the_stats_asgn_name = "DX_STATS_ASGN_" & the_plan_id
+            the_stats_curr_name = "DX_STATS_CURR_" & the_plan_id
+            the_stats_prop_name = "DX_STATS_PROP_" & the_plan_id
+            the_plan_table_name = "DX_PLAN_" & the_plan_id
+            the_sel_features_name = "DX_SelectedFeatures_" & the_plan_id
+            the_plan_geo_name = "DX_PLANGEOG_" & the_plan_id
+
+            'delete the tables
+            'delete the stats_asgn
+
+            the_ole_command = New System.Data.OleDb.OleDbCommand("drop view " & the_stats_asgn_name, oledb_conn)
+            ' Views go first, then tables. There is no handler, so a drop that throws ends the
+            ' method here and everything after it, including the plan record, stays in place.
+            the_ole_command.ExecuteNonQuery()
+
+            the_ole_command = New System.Data.OleDb.OleDbCommand("drop view " & the_stats_curr_name, oledb_conn)
+            the_ole_command.ExecuteNonQuery()
+
+            the_ole_command = New System.Data.OleDb.OleDbCommand("drop view " & the_stats_prop_name, oledb_conn)
+            the_ole_command.ExecuteNonQuery()
+
+            the_ole_command = New System.Data.OleDb.OleDbCommand("drop table " & the_plan_table_name, oledb_conn)
+            the_ole_command.ExecuteNonQuery()
+
+            the_ole_command = New System.Data.OleDb.OleDbCommand("drop table " & the_sel_features_name, oledb_conn)
+            the_ole_command.ExecuteNonQuery()
+
+            'remove the plan geog
+            the_dx_admin = New esriDistGenDBM.DxAdmin_ado
+            the_dx_admin.DXWSPath = sPlanWSPath
+            the_fwsp = the_dx_admin.GetDxWorkspace(sPlanWSPath)
+
+            ' A FeatureClassName points at the plan geography by name without opening it, and
+            ' DeleteByName removes it through the workspace.
+            the_fc_name = New ESRI.ArcGIS.Geodatabase.FeatureClassName
+            the_dset_name = CType(the_fc_name, ESRI.ArcGIS.Geodatabase.IDatasetName)
+            the_ds = CType(the_fwsp, ESRI.ArcGIS.Geodatabase.IDataset)
+            ' The name object needs the workspace's own name so DeleteByName resolves it in the
+            ' plan workspace.
+            the_wsp_name = CType(the_ds.FullName, ESRI.ArcGIS.Geodatabase.IWorkspaceName)
+            the_dset_name.WorkspaceName = the_wsp_name
+            the_dset_name.Name = the_plan_geo_name
+
+            the_delete_by_name = CType(the_fwsp, ESRI.ArcGIS.Geodatabase.IFeatureWorkspaceManage)
+            the_delete_by_name.DeleteByName(the_dset_name)
+
+            ' plan_id is an Integer, so the concatenated statement holds only digits.
+            If Not keep_plan_record Then
+                the_delete_by_plan_id = "delete from dx_plan_data where plan_id = " & the_plan_id
+                the_ole_command = New System.Data.OleDb.OleDbCommand(the_delete_by_plan_id, oledb_conn)
+                the_ole_command.ExecuteNonQuery()
+            End If
+
+        End If
+
+        DeletePlanByName = True
+
+        If Not the_plan_dset Is Nothing Then
             the_plan_dset = Nothing
-
-            If the_plan_id > 0 Then
-                ' Object names are the prefix plus the id. For example, plan_id 12 gives
-                ' DX_STATS_ASGN_12, DX_PLAN_12 and DX_PLANGEOG_12.
-                the_stats_asgn_name = "DX_STATS_ASGN_" & the_plan_id
-                the_stats_curr_name = "DX_STATS_CURR_" & the_plan_id
-                the_stats_prop_name = "DX_STATS_PROP_" & the_plan_id
-                the_plan_table_name = "DX_PLAN_" & the_plan_id
-                the_sel_features_name = "DX_SelectedFeatures_" & the_plan_id
-                the_plan_geo_name = "DX_PLANGEOG_" & the_plan_id
-
-                'delete the tables
-                'delete the stats_asgn
-
-                the_ole_command = New System.Data.OleDb.OleDbCommand("drop view " & the_stats_asgn_name, oledb_conn)
-                ' Views go first, then tables. There is no handler, so a drop that throws ends the
-                ' method here and everything after it, including the plan record, stays in place.
-                the_ole_command.ExecuteNonQuery()
-
-                the_ole_command = New System.Data.OleDb.OleDbCommand("drop view " & the_stats_curr_name, oledb_conn)
-                the_ole_command.ExecuteNonQuery()
-
-                the_ole_command = New System.Data.OleDb.OleDbCommand("drop view " & the_stats_prop_name, oledb_conn)
-                the_ole_command.ExecuteNonQuery()
-
-                the_ole_command = New System.Data.OleDb.OleDbCommand("drop table " & the_plan_table_name, oledb_conn)
-                the_ole_command.ExecuteNonQuery()
-
-                the_ole_command = New System.Data.OleDb.OleDbCommand("drop table " & the_sel_features_name, oledb_conn)
-                the_ole_command.ExecuteNonQuery()
-
-                'remove the plan geog
-                the_dx_admin = New esriDistGenDBM.DxAdmin_ado
-                the_dx_admin.DXWSPath = sPlanWSPath
-                the_fwsp = the_dx_admin.GetDxWorkspace(sPlanWSPath)
-
-                ' A FeatureClassName points at the plan geography by name without opening it, and
-                ' DeleteByName removes it through the workspace.
-                the_fc_name = New ESRI.ArcGIS.Geodatabase.FeatureClassName
-                the_dset_name = CType(the_fc_name, ESRI.ArcGIS.Geodatabase.IDatasetName)
-                the_ds = CType(the_fwsp, ESRI.ArcGIS.Geodatabase.IDataset)
-                ' The name object needs the workspace's own name so DeleteByName resolves it in the
-                ' plan workspace.
-                the_wsp_name = CType(the_ds.FullName, ESRI.ArcGIS.Geodatabase.IWorkspaceName)
-                the_dset_name.WorkspaceName = the_wsp_name
-                the_dset_name.Name = the_plan_geo_name
-
-                the_delete_by_name = CType(the_fwsp, ESRI.ArcGIS.Geodatabase.IFeatureWorkspaceManage)
-                the_delete_by_name.DeleteByName(the_dset_name)
-
-                ' plan_id is an Integer, so the concatenated statement holds only digits.
-                If Not keep_plan_record Then
-                    the_delete_by_plan_id = "delete from dx_plan_data where plan_id = " & the_plan_id
-                    the_ole_command = New System.Data.OleDb.OleDbCommand(the_delete_by_plan_id, oledb_conn)
-                    the_ole_command.ExecuteNonQuery()
-                End If
-
-            End If
-
-            DeletePlanByName = True
-
-            If Not the_plan_dset Is Nothing Then
-                the_plan_dset = Nothing
-            End If
+        End If
 
         Finally
-            If Not oledb_conn Is Nothing Then
-                ' The connection is closed only if still open, also when a drop above has thrown.
-                If oledb_conn.State = ConnectionState.Open Then
-                    oledb_conn.Close()
-                End If
-                oledb_conn = Nothing
+        If Not oledb_conn Is Nothing Then
+            ' The connection is closed only if still open, also when a drop above has thrown.
+            If oledb_conn.State = ConnectionState.Open Then
+                oledb_conn.Close()
             End If
+            oledb_conn = Nothing
+        End If
         End Try
         the_fwsp = Nothing
         the_fc_name = Nothing

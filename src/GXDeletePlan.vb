@@ -200,79 +200,78 @@ ExitSub:
         Dim pDataset As IDataset
         Dim dx_admin As DxAdmin_ado
         Try
+        Dim DBA As New System.Data.OleDb.OleDbDataAdapter("select * from DX_PLAN_DATA " & _
+                                                          "where PLAN_NAME = ?", DBConn)
+        ' OleDb binds "?" by position, so the parameter name is only a label. A null name is sent
+        ' as an empty string.
+        DBA.SelectCommand.Parameters.AddWithValue("PLAN_NAME", If(sPlanName, ""))
+        DBA.Fill(t)
+        If t.Rows.Count <> 0 Then
+            If Not IsDBNull(t.Rows(0).Item("plan_id")) Then lPlanID = t.Rows(0).Item("plan_id")
+        End If
+        t = Nothing
 
-            Dim DBA As New System.Data.OleDb.OleDbDataAdapter("select * from DX_PLAN_DATA " & _
-                                                              "where PLAN_NAME = ?", DBConn)
-            ' OleDb binds "?" by position, so the parameter name is only a label. A null name is sent
-            ' as an empty string.
-            DBA.SelectCommand.Parameters.AddWithValue("PLAN_NAME", If(sPlanName, ""))
-            DBA.Fill(t)
-            If t.Rows.Count <> 0 Then
-                If Not IsDBNull(t.Rows(0).Item("plan_id")) Then lPlanID = t.Rows(0).Item("plan_id")
+        ' A missing row or a null plan_id leaves the id at 0, and then nothing is dropped.
+        If lPlanID > 0 Then
+            ' Names derive from the id, e.g. id 7 gives DX_STATS_ASGN_7, DX_PLAN_7 and
+            ' DX_PLANGEOG_7.
+            sAsgnName = "DX_STATS_ASGN_" & lPlanID
+            sCurrName = "DX_STATS_CURR_" & lPlanID
+            sPropName = "DX_STATS_PROP_" & lPlanID
+            sPlanTblName = "DX_PLAN_" & lPlanID
+            sSelRecsTblName = "DX_SelectedFeatures_" & lPlanID
+            sPlanGeogName = "DX_PLANGEOG_" & lPlanID
+
+            ' Each drop throws if its object is absent, which stops the remaining steps. Objects
+            ' already dropped stay gone.
+            Dim DBCmnd1 As New System.Data.OleDb.OleDbCommand("drop view " & sAsgnName, DBConn)
+            DBCmnd1.ExecuteNonQuery()
+
+            Dim DBCmnd2 As New System.Data.OleDb.OleDbCommand("drop view " & sCurrName, DBConn)
+            DBCmnd2.ExecuteNonQuery()
+
+            Dim DBCmnd3 As New System.Data.OleDb.OleDbCommand("drop view " & sPropName, DBConn)
+            DBCmnd3.ExecuteNonQuery()
+
+            Dim DBCmnd4 As New System.Data.OleDb.OleDbCommand("drop table " & sPlanTblName, DBConn)
+            DBCmnd4.ExecuteNonQuery()
+
+            Dim DBCmnd5 As New System.Data.OleDb.OleDbCommand("drop table " & sSelRecsTblName, DBConn)
+            DBCmnd5.ExecuteNonQuery()
+
+            dx_admin = New DxAdmin_ado
+            dx_admin.DXWSPath = sPlanWSPath
+            ' The feature class is removed through the geodatabase rather than by SQL, so it is
+            ' deleted as a dataset.
+            pWorkspace = dx_admin.GetDxWorkspace(sPlanWSPath)
+            pFeatureClassName = New FeatureClassName
+            pDatasetName = pFeatureClassName
+            pDataset = DirectCast(pWorkspace, IDataset)
+            pWorkspaceName = pDataset.FullName
+            pDatasetName.WorkspaceName = pWorkspaceName
+            pDatasetName.Name = sPlanGeogName
+            pFeatureWorkspace = pWorkspace
+            pFeatureWorkspace.DeleteByName(pDatasetName)
+
+            If keep_plan_record = False Then
+
+                ' The id is an integer, so it is concatenated without quotes.
+                SQLstring = "delete from dx_plan_data " & _
+                    "where plan_id = " & lPlanID
+
+                Dim DBCmnd6 As New System.Data.OleDb.OleDbCommand(SQLstring, DBConn)
+                DBCmnd6.ExecuteNonQuery()
             End If
-            t = Nothing
-
-            ' A missing row or a null plan_id leaves the id at 0, and then nothing is dropped.
-            If lPlanID > 0 Then
-                ' Names derive from the id, e.g. id 7 gives DX_STATS_ASGN_7, DX_PLAN_7 and
-                ' DX_PLANGEOG_7.
-                sAsgnName = "DX_STATS_ASGN_" & lPlanID
-                sCurrName = "DX_STATS_CURR_" & lPlanID
-                sPropName = "DX_STATS_PROP_" & lPlanID
-                sPlanTblName = "DX_PLAN_" & lPlanID
-                sSelRecsTblName = "DX_SelectedFeatures_" & lPlanID
-                sPlanGeogName = "DX_PLANGEOG_" & lPlanID
-
-                ' Each drop throws if its object is absent, which stops the remaining steps. Objects
-                ' already dropped stay gone.
-                Dim DBCmnd1 As New System.Data.OleDb.OleDbCommand("drop view " & sAsgnName, DBConn)
-                DBCmnd1.ExecuteNonQuery()
-
-                Dim DBCmnd2 As New System.Data.OleDb.OleDbCommand("drop view " & sCurrName, DBConn)
-                DBCmnd2.ExecuteNonQuery()
-
-                Dim DBCmnd3 As New System.Data.OleDb.OleDbCommand("drop view " & sPropName, DBConn)
-                DBCmnd3.ExecuteNonQuery()
-
-                Dim DBCmnd4 As New System.Data.OleDb.OleDbCommand("drop table " & sPlanTblName, DBConn)
-                DBCmnd4.ExecuteNonQuery()
-
-                Dim DBCmnd5 As New System.Data.OleDb.OleDbCommand("drop table " & sSelRecsTblName, DBConn)
-                DBCmnd5.ExecuteNonQuery()
-
-                dx_admin = New DxAdmin_ado
-                dx_admin.DXWSPath = sPlanWSPath
-                ' The feature class is removed through the geodatabase rather than by SQL, so it is
-                ' deleted as a dataset.
-                pWorkspace = dx_admin.GetDxWorkspace(sPlanWSPath)
-                pFeatureClassName = New FeatureClassName
-                pDatasetName = pFeatureClassName
-                pDataset = DirectCast(pWorkspace, IDataset)
-                pWorkspaceName = pDataset.FullName
-                pDatasetName.WorkspaceName = pWorkspaceName
-                pDatasetName.Name = sPlanGeogName
-                pFeatureWorkspace = pWorkspace
-                pFeatureWorkspace.DeleteByName(pDatasetName)
-
-                If keep_plan_record = False Then
-
-                    ' The id is an integer, so it is concatenated without quotes.
-                    SQLstring = "delete from dx_plan_data " & _
-                        "where plan_id = " & lPlanID
-
-                    Dim DBCmnd6 As New System.Data.OleDb.OleDbCommand(SQLstring, DBConn)
-                    DBCmnd6.ExecuteNonQuery()
-                End If
             
 			
-            End If
-            DeletePlanByName = True
-            If Not t Is Nothing Then t = Nothing
+        End If
+        DeletePlanByName = True
+        If Not t Is Nothing Then t = Nothing
         Finally
-            If Not DBConn Is Nothing Then
-                If DBConn.State = ConnectionState.Open Then DBConn.Close()
-                DBConn = Nothing
-            End If
+        If Not DBConn Is Nothing Then
+            If DBConn.State = ConnectionState.Open Then DBConn.Close()
+            DBConn = Nothing
+        End If
         End Try
         pWorkspace = Nothing
         pFeatureClassName = Nothing
