@@ -253,11 +253,13 @@ Module MakePlanGeography
         If bImport = False Then
             aTopoOper = GetDissolvedPoly(aCensusFC, pSR, "", "")
             ' Z and M awareness are turned off to match HasZ and HasM = False in the geometry
-            ' definition below.
-            pGeomZ = aTopoOper
-            pGeomZ.ZAware = False
-            pGeomM = aTopoOper
-            pGeomM.MAware = False
+            ' definition below. A failed dissolve, already reported, leaves row 0 without a shape.
+            If Not aTopoOper Is Nothing Then
+                pGeomZ = aTopoOper
+                pGeomZ.ZAware = False
+                pGeomM = aTopoOper
+                pGeomM.MAware = False
+            End If
         End If
         pFields = New Fields
         pField = New Field
@@ -334,6 +336,8 @@ Module MakePlanGeography
             pWorkspace = pWS
 
             pFC = pFClass
+            ' A failed creation has already been reported; there is no class to fill.
+            If pFC Is Nothing Then Exit Sub
             ' Numbered districts start with an empty polygon whose Z and M awareness match the
             ' class.
             pDistPoly = New Polygon
@@ -356,17 +360,17 @@ Module MakePlanGeography
                 End If
             Next
 
+            If Not (pFeatCur Is Nothing) Then
+                ' Releasing the COM cursor completes the buffered inserts and frees the class for
+                ' the schema change below.
+                If System.Runtime.InteropServices.Marshal.IsComObject(pFeatCur) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatCur)
+            End If
+
             pCLSID = New UID
             ' The "b" format gives the braced GUID string that UID.Value accepts as a class
             ' identifier.
             pCLSID.Value = GetType(esriDistGenDx.DxClassExtension).GUID.ToString("b")
             UpdateClassSchema(pFWS, sPlanGeogTable, sPlanName, sPlanName, pCLSID)
-
-            If Not (pFeatCur Is Nothing) Then
-                ' Releasing the COM cursor completes the buffered inserts and frees the class for
-                ' the schema change above.
-                If System.Runtime.InteropServices.Marshal.IsComObject(pFeatCur) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatCur)
-            End If
             pAdmin = Nothing
             pWorkspace = Nothing
             pWorkspace = Nothing
@@ -443,7 +447,7 @@ Module MakePlanGeography
     End Function
     ''' <summary>
     ''' Sets the alias name and model name, and attaches the class extension when pCUID is given.
-    ''' Any error is caught and not reported.
+    ''' Any error is caught and shown in a message.
     ''' </summary>
     Public Sub UpdateClassSchema(ByRef pFeatWS As IFeatureWorkspace, ByRef sFCName As String, ByRef sAliasName As String, ByRef sModelName As String, ByRef pCUID As IUID)
 
@@ -472,7 +476,7 @@ Module MakePlanGeography
             End If
 
         Catch ex As Exception
-
+            MsgBox("Error in UpdateClassSchema.  " + Err.Number.ToString + " " + Err.Description)
         End Try
 
     End Sub

@@ -161,12 +161,15 @@ Public Class CCreateNewPlan
   End Property
 
   ''' <summary>
-  ''' Passes the document and map stored in OnCreate, not ones read again at click time.
-  ''' CallFromArcMap is set before MakeNewPlan runs.
+  ''' Passes the document and its focus map as they are at click time, since the user may have
+  ''' opened another document or changed the map since OnCreate. CallFromArcMap is set before
+  ''' MakeNewPlan runs.
   ''' </summary>
   Private Sub ICommand_OnClick() Implements ICommand.OnClick
 
     Dim pClass As PlanFactoryGen
+    m_pMxDoc = Me.m_pApp.Document
+    m_pMap = Me.m_pMxDoc.FocusMap
     pClass = New PlanFactoryGen()
     pClass.CallFromArcMap = True
     pClass.CurrApp = Me.m_pApp
@@ -177,8 +180,8 @@ Public Class CCreateNewPlan
   End Sub
 
   ''' <summary>
-  ''' Runs once when ArcMap creates the command. The document and its focus map are read only here
-  ''' and never refreshed.
+  ''' Runs once when ArcMap creates the command. The document and its focus map read here are read
+  ''' again at each click.
   ''' </summary>
   Private Sub ICommand_OnCreate(ByVal hook As Object) Implements ICommand.OnCreate
 
@@ -322,6 +325,7 @@ Public Class CreateDXWorkspace
     Dim pForm As frmDXWorkspace
     pForm = New frmDXWorkspace
     pForm.ShowDialog()
+    pForm.Dispose()
     pForm = Nothing
 
   End Sub

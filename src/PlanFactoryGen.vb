@@ -506,7 +506,7 @@ Public Class PlanFactoryGen
         ' Every census geography row gets a plan row, unlocked and unassigned (district 0). An
         ' empty source table leaves the plan table empty.
         Do While Not pSGRow Is Nothing
-            pPlanRowBuf.Value(pPlanRowBuf.Fields.FindField(m_pPlanProperties.SAKeyFld)) = pSGRow.Value(pSGRow.Fields.FindField(m_pPlanProperties.SGKeyFld))
+            pPlanRowBuf.Value(pPlanRowBuf.Fields.FindField(m_pPlanProperties.SGKeyFld)) = pSGRow.Value(pSGRow.Fields.FindField(m_pPlanProperties.SGKeyFld))
             pPlanRowBuf.Value(pPlanRowBuf.Fields.FindField("DIST_ID")) = 0
             pPlanRowBuf.Value(pPlanRowBuf.Fields.FindField("PROP_ID")) = 0
             pPlanRowBuf.Value(pPlanRowBuf.Fields.FindField("LOCK_STATUS")) = "UNLOCKED"
@@ -769,7 +769,7 @@ Public Class PlanFactoryGen
             sPropQueryDef = sPropQueryDef & "FROM " & sSGTable & " " & _
                             "INNER JOIN " & sPlanTable & " ON [" & sSGTable & "].[" & _
                                 sSGFld & "]=[" & _
-                                sPlanTable & "].[" & sSGFld & "] where " & sUniverseFieldName & " > 0"
+                                sPlanTable & "].[" & sPlanSGFld & "] where " & sUniverseFieldName & " > 0"
 
             sPropQueryDef = sPropQueryDef & " GROUP BY [" & sPlanTable & "].[PROP_ID], [" & _
                 sPlanTable & "].[PROP_NAME]; "

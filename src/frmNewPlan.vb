@@ -183,9 +183,9 @@ Friend Class frmNewPlan
 					' there is nothing to divide by.
 					If Len(cbxNumDist.Text) = 0 Then
 						bSetTargetValue = True
-					ElseIf CDbl(cbxNumDist.Text) = 0 Then
-						bSetTargetValue = True
 					ElseIf Not IsNumeric(cbxNumDist.Text) Then
+						bSetTargetValue = True
+					ElseIf CDbl(cbxNumDist.Text) = 0 Then
 						bSetTargetValue = True
 					End If
 					If bSetTargetValue Then
@@ -211,6 +211,7 @@ Friend Class frmNewPlan
 				' The optimal value field is shown only when it differs from the universe field.
 				If m_pPlanProperties.TargetFieldName <> m_pPlanProperties.UniverseFieldName Then
 					lblTargetFld.Visible = True
+					txtOptimField.Visible = True
 					txtOptimField.Text = m_pPlanProperties.TargetFieldName
 				Else
 					lblTargetFld.Visible = False
@@ -385,6 +386,7 @@ NormalExit:
                     txtDevField.Text = m_pPlanProperties.TargetFieldName + "_DEV"
                     If m_pPlanProperties.TargetFieldName <> m_pPlanProperties.UniverseFieldName Then
                         lblTargetFld.Visible = True
+                        txtOptimField.Visible = True
                         txtOptimField.Text = m_pPlanProperties.TargetFieldName
                     Else
                         lblTargetFld.Visible = False
@@ -620,7 +622,9 @@ NormalExit:
             Exit Sub
         End If
         
-        Dim DeviationValue As Double = m_pPlanProperties.TotalTargetValue / CDbl(cbxNumDist.Text)
+        ' The estimate falls back to the universe total when there is no target total, as the
+        ' suggested target does.
+        Dim DeviationValue As Double = IIf(m_pPlanProperties.TotalTargetValue > 0, m_pPlanProperties.TotalTargetValue, m_pPlanProperties.TotalPop) / CDbl(cbxNumDist.Text)
 
         If (CDbl(txtOptiTarget.Text) <= 0) Then
 			MsgBox("Target value must be a positive non-zero value.", MsgBoxStyle.Information, "Create New Plan")

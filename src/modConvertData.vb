@@ -344,6 +344,8 @@ CleanUp:
 
                     ' This is a recycling cursor, so each feature is read before the next call
                     ' reuses it.
+                    ' The previous batch's cursor is released first; the last one is released below.
+                    If pFeatCursor IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(pFeatCursor) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatCursor)
                     pFeatCursor = InFC.Search(pQf, True)
 
                     pFeat = pFeatCursor.NextFeature
@@ -371,11 +373,11 @@ CleanUp:
                     'KEEP LOOKING
                 Next
 
-                ' The ratio sum starts at 1 and is averaged over lNumSamples. When the average is
+                ' The ratio sum starts at 1 and is averaged over the sampled ids. When the average is
                 ' above 0.5, the features are roughly square and the grid is the midpoint of the
                 ' smallest and largest extents. For example, with a minimum of 10 and a maximum of
                 ' 200 the grid is 105. Otherwise it is half the largest extent, so 200 gives 100.
-                If (dMeanSize / lNumSamples) > 0.5 Then
+                If (dMeanSize / vList.Count) > 0.5 Then
                     'Features are about the same width as height
                     DefaultIndexGrid = ((dMinExtent) + ((dMaxExtent - dMinExtent) / 2)) * 1.0
                 Else
@@ -560,19 +562,23 @@ CleanUp:
 		pInDSName.WorkspaceName = pInName
 		' The match is case-insensitive and ignores surrounding spaces. If no POLYGON class
 		' exists, pInSubName ends as Nothing and the Open below raises, which the error handler
-		' reports.
-		pEnumDSName = pInDSName.SubsetNames
-		pEnumDSName.Reset()
-		pInSubName = pEnumDSName.Next
-		While Not (pInSubName Is Nothing)
-			If TypeOf pInSubName Is IFeatureClassName Then
-				If Trim(UCase(pInSubName.Name)) = "POLYGON" Then
-					Exit While
-				End If
-			End If
+		' reports. A table is opened from its own name.
+		If bOutFC Then
+			pEnumDSName = pInDSName.SubsetNames
+			pEnumDSName.Reset()
 			pInSubName = pEnumDSName.Next
-		End While
-		pInFName = pInSubName
+			While Not (pInSubName Is Nothing)
+				If TypeOf pInSubName Is IFeatureClassName Then
+					If Trim(UCase(pInSubName.Name)) = "POLYGON" Then
+						Exit While
+					End If
+				End If
+				pInSubName = pEnumDSName.Next
+			End While
+			pInFName = pInSubName
+		Else
+			pInFName = pInDSName
+		End If
         pInData = pInFName.Open
 
 		pFields = pInData.Fields

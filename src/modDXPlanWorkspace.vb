@@ -135,7 +135,7 @@ Module modDXPlanWorkspace
         pFldDefCol.Add("MINOR", vb6.esriFieldTypeSmallInteger, 10)
         pFldDefCol.Add("BUGFIX", vb6.esriFieldTypeSmallInteger, 10)
         pFldDefCol.Add("DESCRIPTION", vb6.esriFieldTypeString, 96)
-        pFldDefCol.Add("RELEASE", vb6.esriFieldTypeSmallInteger, 10)
+        pFldDefCol.Add("RELEASE", vb6.esriFieldTypeInteger, 10)
         Call CreateNewTable("DX_RELEASE", pFWS, pFldDefCol)
 
         'setup the fields for the Release Table
@@ -150,14 +150,18 @@ Module modDXPlanWorkspace
         pRB.Value(pRB.Fields.FindField("BUGFIX")) = 0
         pRB.Value(pRB.Fields.FindField("DESCRIPTION")) = "Build 0029, 06/18/2021"
         pRB.Value(pRB.Fields.FindField("RELEASE")) = 40001
-        pCur.InsertRow(pRB)
+        Try
+            pCur.InsertRow(pRB)
 
-        ' Flush has to come before the cursor is released, or the buffered row can be lost.
-        pCur.Flush()
-        If Not pCur Is Nothing Then
-            ' Frees the COM cursor now instead of waiting for garbage collection.
-            If System.Runtime.InteropServices.Marshal.IsComObject(pCur) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCur)
-        End If
+            ' Flush has to come before the cursor is released, or the buffered row can be lost.
+            pCur.Flush()
+        Finally
+            If Not pCur Is Nothing Then
+                ' Frees the COM cursor now instead of waiting for garbage collection, also when
+                ' the insert or the flush fails.
+                If System.Runtime.InteropServices.Marshal.IsComObject(pCur) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCur)
+            End If
+        End Try
         pFldDefCol = Nothing
         pTable = Nothing
         pCur = Nothing

@@ -41,14 +41,15 @@ Public Class PlanTests
   End Sub
 
   ' Creates plan sPlan through the map command with the wizard finished by its own controls; returns the map app
-  ' (the caller shuts it down).
-  Friend Shared Function CreatePlanFromMap(ByVal sWS As String, ByVal sPlan As String, Optional ByVal d As UiDriver = Nothing) As ESRI.ArcGIS.ArcMapUI.MxApplication
+  ' (the caller shuts it down). sOpenDoc: a map document the user opens after the command was created.
+  Friend Shared Function CreatePlanFromMap(ByVal sWS As String, ByVal sPlan As String, Optional ByVal d As UiDriver = Nothing, Optional ByVal sOpenDoc As String = Nothing) As ESRI.ArcGIS.ArcMapUI.MxApplication
     Dim pApp = NewMapApp()
     Dim pExt As esriDistGenDx.IDxExtension = pApp.FindExtensionByName("Generic Districting Extension")
     pExt.Workspace = New ESRI.ArcGIS.DataSourcesGDB.AccessWorkspaceFactory().OpenFromFile(sWS, 0)
     pExt.PGDBFile = sWS
     Dim pCmd As ESRI.ArcGIS.SystemUI.ICommand = New garnoVan.CCreateNewPlan
     pCmd.OnCreate(pApp)
+    If sOpenDoc IsNot Nothing Then pApp.OpenDocument(sOpenDoc)
     Using pOwn As UiDriver = If(d Is Nothing, New UiDriver, Nothing)
       Dim pDriver As UiDriver = If(d, pOwn)
       pDriver.OnForm(Of garnoVan.FWizard)(Sub(f) FinishWizard(f, sPlan))
@@ -104,6 +105,20 @@ Public Class PlanTests
       Assert.Equal("DX_PLAN_1", CType(pMap, IStandaloneTableCollection).StandaloneTable(0).Name)
       Assert.Equal("Plan:  PlanA", pApp.Caption)
       Assert.True(File.ReadAllText(Path.ChangeExtension(sXml, ".mxd")).Contains("dataset=""Dx_PlanGeog_1"""))
+    Finally
+      pApp.Shutdown()
+    End Try
+  End Sub
+
+  <Fact>
+  Public Sub CreateNewPlan_AfterAnotherDocumentIsOpened_BuildsThePlanInThatDocumentsMapAlone()
+    Dim sWS As String = NewPlanWorkspace()
+    AddSourceGeography(sWS)
+    CreatePlanFromMap(sWS, "PlanA").Shutdown()
+    Dim pApp = CreatePlanFromMap(sWS, "PlanB", sOpenDoc:=Path.Combine(Path.GetDirectoryName(sWS), "plans_dxm", "PlanA.mxd"))
+    Try
+      Dim pMap As IMap = pApp.MxDocument.FocusMap
+      Assert.Equal({"PlanB", "tracts"}, Enumerable.Range(0, pMap.LayerCount).Select(Function(i) pMap.Layer(i).Name))
     Finally
       pApp.Shutdown()
     End Try

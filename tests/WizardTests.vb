@@ -126,4 +126,30 @@ Public Class WizardTests
     Assert.Contains("<var name=""POP_DEV""", p.VarSetsXml)
   End Sub
 
+  <Fact>
+  Public Sub CreateNewPlan_Dialog_SourceWithoutTargetTotal_TakesATargetNearThePopulationShare()
+    Dim sPlanWS As String = NewPlanWorkspace()
+    AddSourceGeography(sPlanWS)
+    SourceTests.Query(sPlanWS, "UPDATE DX_SG SET SUM_OPTI = 0")
+    Dim pExt As esriDistGenDx.DxExtension = Nothing
+    Dim cmd As ICommand = NewPlanCommand(sPlanWS, pExt)
+    pExt.UseWizard = False
+    Using d As New UiDriver
+      d.OnForm(Of garnoVan.frmNewPlan)(Sub(f) f.BeginInvoke(New Action(
+        Sub()
+          f.chxSingleDataSource.CheckState = CheckState.Checked
+          f.cbxNumDist.Text = "2"
+          f.txtPlanName.Text = "PlanA"
+          ' The population share is 1000 / 2 districts.
+          f.txtOptiTarget.Text = "600"
+          f.cmdOK.PerformClick()
+          If f.Visible Then f.cmdCancel.PerformClick()
+        End Sub)))
+      Record.Exception(Sub() cmd.OnClick())
+      Assert.DoesNotContain(d.Messages, Function(m) m.Contains("too large"))
+    End Using
+    Dim p As esriDistGenPlan.IPlanProperties = CType(pExt.Plan, esriDistGenPlan.IPlanProperties)
+    Assert.Equal({"PlanA", "600"}, {p.PlanName, CStr(p.IdealPop)})
+  End Sub
+
 End Class

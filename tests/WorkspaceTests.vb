@@ -38,6 +38,8 @@ Public Class WorkspaceTests
     End Using
 
     Assert.Equal({"4|0|0|Build 0029, 06/18/2021|40001"}, Query(sPath, "SELECT MAJOR, MINOR, BUGFIX, DESCRIPTION, CAST(RELEASE AS TEXT) FROM DX_RELEASE"))
+    ' 40001 needs a long integer column; a small integer holds at most 32767.
+    Assert.Equal({"INTEGER"}, Query(sPath, "SELECT type FROM pragma_table_info('DX_RELEASE') WHERE name = 'RELEASE'"))
     Assert.Equal("SG_NAME_ID,SG_NAME,SG_DESC,SG_TABNAME,SG_COLNAME,SG_COLTYPE,SG_COLWIDTH,UNIV_COL,OPTI_COL,SUM_UNIV,SUM_OPTI,VARSXML,FEATURES", Columns(sPath, "DX_SG"))
     Assert.Equal("SA_NAME_ID,SA_NAME,SA_DESC,SA_TABNAME,SA_COLNAME,SA_COLTYPE,UNIV_COL,OPTI_COL,SUM_UNIV,SUM_OPTI,VARSXML", Columns(sPath, "DX_SA"))
     Assert.Equal("PLAN_ID,PLAN_NAME,SG_NAME_ID,SA_NAME_ID,DX_VAR_TAB,DATE_CREATED,PLAN_XML,PLAN_WS_PATH,NUMBER_DIST", Columns(sPath, "DX_PLAN_DATA"))
