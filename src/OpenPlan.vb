@@ -649,8 +649,9 @@ ExitSub:
             pIDxEdit = Nothing
 
         Catch ex As Exception
-            ' The error is shown and swallowed, so OnClick goes on to open the new plan.
+            ' The error is shown and passed on, so OnClick stops before the map is cleared.
             MsgBox("Error in SaveCurrentEdits.")
+            Throw
         End Try
 
     End Sub

@@ -117,7 +117,11 @@ Imports ESRI.ArcGIS.Geoprocessor
                 m_pProgDialog.Title = "Repair Plan Geography"
                 m_pProgDialog.ShowDialog()
 
+                ' PopulatePlanGeog replaces m_pProgDialog with its own dialog, so this one is kept
+                ' to be hidden once the repair is done.
+                Dim pRepairDialog As IProgressDialog2 = m_pProgDialog
                 PopulatePlanGeog(pPlan, True, False)
+                pRepairDialog.HideDialog()
 
                 m_pStepProg = Nothing
                 m_pProgfact = Nothing
@@ -347,8 +351,8 @@ Imports ESRI.ArcGIS.Geoprocessor
 
     ''' <summary>
     ''' Writes the polygon into the first feature whose DIST_ID matches, and later matches are left
-    ''' alone. If nothing matches, pFeat is Nothing and the failure ends in the message box below
-    ''' rather than reaching the caller.
+    ''' alone. If nothing matches, pFeat is Nothing and the failure ends in the message box below,
+    ''' and m_bErrors tells Repare that errors occurred.
     ''' </summary>
     Private Sub assignDistFeature(ByRef pFeatcls As IFeatureClass, ByVal nDistID As Object, ByVal sDistNamePrefix As String, Optional ByRef pPoly As IPolygon = Nothing)
         Try
@@ -403,6 +407,7 @@ Imports ESRI.ArcGIS.Geoprocessor
 
         Catch ex As Exception
             MsgBox("assignDistFeature " & Err.Number & " " & Err.Description, MsgBoxStyle.Exclamation, "Error ")
+            m_bErrors = True
         End Try
 
     End Sub

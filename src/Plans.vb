@@ -34,10 +34,11 @@ Imports System.Runtime.InteropServices
     End Sub
 
     ''' <summary>
-    ''' Once the cursor has passed m_nCounter it stays put and a message box is shown instead.
+    ''' Once the cursor has reached m_nCounter, one past the last plan, it stays put and a message box
+    ''' is shown instead.
     ''' </summary>
     Public Sub nextItem()
-        If m_Idx > m_nCounter Then
+        If m_Idx >= m_nCounter Then
             MsgBox("Index out of range. ")
         Else
             m_Idx = m_Idx + 1
@@ -95,7 +96,7 @@ Imports System.Runtime.InteropServices
     ''' </summary>
     Public ReadOnly Property HRef() As String
         Get
-            If m_Idx > m_nCounter Then
+            If m_Idx >= m_nCounter Then
                 MsgBox("Index out of range. ")
             Else
                 Return CStr(m_colHRef.Item(m_Idx))
@@ -105,7 +106,7 @@ Imports System.Runtime.InteropServices
 
     Public ReadOnly Property Status() As String
         Get
-            If m_Idx > m_nCounter Then
+            If m_Idx >= m_nCounter Then
                 MsgBox("Index out of range. ")
             Else
                 Return CStr(m_colStatus.Item(m_Idx))
@@ -115,7 +116,7 @@ Imports System.Runtime.InteropServices
 
     Public ReadOnly Property StateName() As String
         Get
-            If m_Idx > m_nCounter Then
+            If m_Idx >= m_nCounter Then
                 MsgBox("Index out of range. ")
             Else
                 Return CStr(m_colStateName.Item(m_Idx))
@@ -126,7 +127,7 @@ Imports System.Runtime.InteropServices
 
     Public ReadOnly Property PlanID() As String
         Get
-            If m_Idx > m_nCounter Then
+            If m_Idx >= m_nCounter Then
                 MsgBox("Index out of range. ")
             Else
                 Return CStr(m_colPlanID.Item(m_Idx))
@@ -135,7 +136,7 @@ Imports System.Runtime.InteropServices
     End Property
     Public ReadOnly Property Year_Renamed() As String
         Get
-            If m_Idx > m_nCounter Then
+            If m_Idx >= m_nCounter Then
                 MsgBox("Index out of range. ")
             Else
                 Return CStr(m_colYear.Item(m_Idx))
@@ -145,7 +146,7 @@ Imports System.Runtime.InteropServices
 
     Public ReadOnly Property State() As String
         Get
-            If m_Idx > m_nCounter Then
+            If m_Idx >= m_nCounter Then
                 MsgBox("Index out of range. ")
             Else
                 Return CStr(m_colState.Item(m_Idx))
@@ -155,7 +156,7 @@ Imports System.Runtime.InteropServices
 
     Public ReadOnly Property PlanName() As String
         Get
-            If m_Idx > m_nCounter Then
+            If m_Idx >= m_nCounter Then
                 MsgBox("Index out of range. ")
             Else
                 Return CStr(m_colPlanName.Item(m_Idx))
@@ -166,7 +167,7 @@ Imports System.Runtime.InteropServices
 
     Public ReadOnly Property PlanStatsTable() As String
         Get
-            If m_Idx > m_nCounter Then
+            If m_Idx >= m_nCounter Then
                 MsgBox("Index out of range. ")
             Else
                 Return CStr(m_colPlanStatsTable.Item(m_Idx))
@@ -176,7 +177,7 @@ Imports System.Runtime.InteropServices
 
     Public ReadOnly Property PlanGeogTable() As String
         Get
-            If m_Idx > m_nCounter Then
+            If m_Idx >= m_nCounter Then
                 MsgBox("Index out of range. ")
             Else
                 Return CStr(m_colPlanGeogTable.Item(m_Idx))
@@ -187,7 +188,7 @@ Imports System.Runtime.InteropServices
 
     Public ReadOnly Property PlanType() As String
         Get
-            If m_Idx > m_nCounter Then
+            If m_Idx >= m_nCounter Then
                 MsgBox("Index out of range. ")
             Else
                 Return CStr(m_colPlanType.Item(m_Idx))
@@ -196,7 +197,7 @@ Imports System.Runtime.InteropServices
     End Property
     Public ReadOnly Property PlanGroupName() As String
         Get
-            If m_Idx > m_nCounter Then
+            If m_Idx >= m_nCounter Then
                 MsgBox("Index out of range. ")
             Else
                 Return CStr(m_colPlanGroupName.Item(m_Idx))

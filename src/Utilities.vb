@@ -306,6 +306,7 @@ CleanUp:
         Exit Function
 ErrorHandler:
         MsgBox("Error in PopulateVarsTable. Error Number: " & Err.Number & ". Error Description: " & Err.Description, MsgBoxStyle.Information, "Populate A Plan Table")
+        Resume CleanUp
     End Function
 
 
@@ -443,7 +444,7 @@ ErrorHandler:
         Dim pRowBuf As ESRI.ArcGIS.Geodatabase.IRowBuffer
         pRowBuf = pTable.CreateRowBuffer
 
-        ' Fields are looked up by name. Any failure ends the sub silently, leaving the row
+        ' Fields are looked up by name. Any failure is raised to the caller, leaving the row
         ' uninserted.
         pRowBuf.Value(pRowBuf.Fields.FindField("DXVAR")) = pPropSet.GetProperty("DXVAR")
         pRowBuf.Value(pRowBuf.Fields.FindField("TYPE")) = pPropSet.GetProperty("TYPE")
@@ -458,6 +459,7 @@ ErrorHandler:
 
         Exit Sub
 ErrorHandler:
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
     'RETURN THE PATH FROM THE RAW FILE PATH
@@ -476,12 +478,11 @@ ErrorHandler:
         Dim sFileName As String
         Dim sFilePath As String
 
-        ' The path must contain a backslash. With none, nLoc is 0 and Left receives a length of
-        ' -1, which raises an error. For example, "C:\data\plan.mdb" gives folder "C:\data" and
-        ' file "plan.mdb".
+        ' With no backslash, nLoc is 0, the folder is "" and the file is the whole path. For
+        ' example, "C:\data\plan.mdb" gives folder "C:\data" and file "plan.mdb".
         nLoc = InStrRev(sPath, "\")
         sFileName = Right(sPath, Len(sPath) - nLoc)
-        sFilePath = Left(sPath, nLoc - 1)
+        sFilePath = Left(sPath, Max(nLoc - 1, 0))
         ' An iOption of 0 returns the folder; any other value returns the file name.
         If iOption = 0 Then '//Folder OR path
             GetFilePathName = sFilePath
@@ -546,6 +547,7 @@ ErrorHandler:
             ' and leaves 6 in the table.
             nNextID = pRow.Value(0)
             nNextID = nNextID + 1
+            If pCursor IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(pCursor) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
             pCursor = pTable.Update(Nothing, False)
             pRow = pCursor.NextRow
             pRow.Value(0) = nNextID
@@ -896,8 +898,8 @@ ErrorHandler:
     ' CONFIRM CONTENTS IN A PLAN GEOGRAPHY FIELD ARE UNIQUE
     Public Function FieldUnique(ByVal pTable As ESRI.ArcGIS.Geodatabase.ITable, ByVal nFldIndex As Integer) As Boolean
 
-        ' FieldUnique is already True before the scan, so an error part-way through leaves it
-        ' True.
+        ' FieldUnique is already True before the scan; an error part-way through, such as a null
+        ' value that cannot be a string key, sets it to False.
         On Error GoTo ErrorHandler
 
         Dim pDict As System.Collections.Generic.Dictionary(Of String, String)
@@ -936,7 +938,7 @@ ErrorHandler:
 
         Exit Function
 ErrorHandler:
-
+        FieldUnique = False
 
     End Function
 

@@ -12,8 +12,8 @@ Friend Module XMLFunctions
         objXML.XmlResolver = Nothing
         Try
             objXML.Load(tData)
-        Catch
-            MsgBox(vbCr & vbLf)
+        Catch ex As Exception
+            MsgBox(tData & vbCr & vbLf & ex.Message)
         End Try
         ' When loading fails, the returned document has no root element, so callers must check
         ' DocumentElement before using it.
@@ -168,7 +168,7 @@ Friend Module XMLFunctions
         ' with other sets but none named this way gets none.
         If pSetList.Count = 0 Then
             Dim pNewSet As Object
-            pNewSet = oXML.CreateElement(XmlNodeType.Element, "set", "")
+            pNewSet = oXML.CreateNode(XmlNodeType.Element, "set", "")
             pNewSet.setAttribute("name", "Custom Variables")
             oXML.DocumentElement.AppendChild(pNewSet)
         End If
@@ -184,14 +184,14 @@ Friend Module XMLFunctions
         Dim pChild As Object
         Dim pNLSet As XmlNodeList
         Dim pSetNode As Object
-        pNLSet = pXML.DocumentElement.GetElementsByTagName("set[@name='Custom Variables']", "")
+        pNLSet = pXML.DocumentElement.SelectNodes(".//set[@name='Custom Variables']")
         If pNLSet.Count > 0 Then
             pSetNode = pNLSet.Item(0)
             If bReplace Then
-                pNLSet = pXML.DocumentElement.GetElementsByTagName("var[@name='" & UCase(sName) & "']", "")
+                pNLSet = pXML.DocumentElement.SelectNodes(".//var[@name='" & UCase(sName) & "']")
                 pChild = pNLSet.Item(0)
             Else
-                pChild = pXML.CreateElement(XmlNodeType.Element, "var", "")
+                pChild = pXML.CreateNode(XmlNodeType.Element, "var", "")
             End If
 
             Dim curSqlPart As String = ReturnSQL(UCase(sName), sDefinition)
@@ -292,7 +292,7 @@ Friend Module XMLFunctions
             oXML = New XmlDocument
         End If
         Dim pSchema As Object
-        pSchema = oXML.CreateElement(XmlNodeType.Element, "vars", "")
+        pSchema = oXML.CreateNode(XmlNodeType.Element, "vars", "")
         oXML.AppendChild(pSchema)
     End Sub
 
@@ -309,10 +309,10 @@ Friend Module XMLFunctions
         If pNL.Count > 0 Then
             pVarsNode = pNL.Item(0)
             If bReplace Then
-                pNL = pXML.DocumentElement.GetElementsByTagName("var[@name='" & UCase(sName) & "']")
+                pNL = pXML.DocumentElement.SelectNodes(".//var[@name='" & UCase(sName) & "']")
                 pVarNode = pNL.Item(0)
             Else
-                pVarNode = pXML.CreateElement(XmlNodeType.Element, "var", "")
+                pVarNode = pXML.CreateNode(XmlNodeType.Element, "var", "")
             End If
             pVarNode.setAttribute("name", sName)
             pVarNode.setAttribute("dxtype", pPropSet.GetProperty("DXTYPE"))
@@ -533,7 +533,7 @@ Friend Module XMLFunctions
             oXML = New XmlDocument
         End If
         Dim pSchema As Object
-        pSchema = oXML.CreateElement(XmlNodeType.Element, "symbolcolors", "")
+        pSchema = oXML.CreateNode(XmlNodeType.Element, "symbolcolors", "")
         oXML.AppendChild(pSchema)
     End Sub
     Function InsertColorNode(ByRef pXML As XmlDocument, ByVal nID As Integer, ByRef pColor As ESRI.ArcGIS.Display.IRgbColor) As Boolean
@@ -543,7 +543,7 @@ Friend Module XMLFunctions
         pNL = pXML.GetElementsByTagName("symbolcolors", "")
         If pNL.Count > 0 Then
             pColorsNode = pNL.Item(0)
-            pColorNode = pXML.CreateElement(XmlNodeType.Element, "color", "")
+            pColorNode = pXML.CreateNode(XmlNodeType.Element, "color", "")
             ' Str puts a leading space before non-negative numbers, e.g. 5 is stored as " 5", so
             ' readers must trim before parsing.
             pColorNode.setAttribute("id", Str(nID))

@@ -127,6 +127,7 @@ Friend Class frmOpenPlan
         GoTo CleanUp
 ErrHandler:
         MsgBox("Error in cmdOK_Click. Error number: " & Err.Number & " Description: " & Err.Description, MsgBoxStyle.Information, "Click Event")
+        m_bCancel = True
 CleanUp:
         ' The COM cursor is released now instead of waiting for garbage collection.
         If Not (pCursor Is Nothing) AndAlso Runtime.InteropServices.Marshal.IsComObject(pCursor) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
@@ -134,7 +135,7 @@ CleanUp:
         pCursor = Nothing
         pRow = Nothing
         pXMLStream = Nothing
-        ' The form is hidden even after an error, so the caller sees CancelForm False; the
+        ' The form is hidden even after an error, and the caller then sees CancelForm True; the
         ' validation exits above return early and leave the dialog open for correction.
         Me.Visible = False
     End Sub
@@ -193,6 +194,11 @@ CleanUp:
         Dim Cancel As Boolean = eventArgs.Cancel
         Dim UnloadMode As System.Windows.Forms.CloseReason = eventArgs.CloseReason
         'This will ensure that the form will not be closed but just made invisible
+        ' Closed by the user while shown, the dialog counts as cancelled.
+        If Me.Visible Then
+            m_bCancel = True
+            Cancel = True
+        End If
         Me.Visible = False
         eventArgs.Cancel = Cancel
     End Sub
