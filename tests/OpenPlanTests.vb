@@ -124,4 +124,46 @@ Public Class OpenPlanTests
     End Try
   End Sub
 
+  ' The Open Plan dialog closed with its window's close button cancels, as Cancel does.
+  <Fact>
+  Public Sub OpenPlan_DialogClosedByTheWindow_LeavesTheMap()
+    Dim pApp = NewMapApp()
+    Try
+      Dim pCmd As ICommand = New garnoVan.OpenPlan
+      pCmd.OnCreate(pApp)
+      Using d As New UiDriver
+        d.OnForm(Of garnoVan.frmOpenPlan)(Sub(f) f.Close())
+        pCmd.OnClick()
+        Assert.Empty(d.Messages)
+      End Using
+      Assert.Equal("ArcMap", pApp.Caption)
+    Finally
+      pApp.Shutdown()
+    End Try
+  End Sub
+
+  ' OK in the Open Plan dialog when the plan's XML cannot be written out (a folder holds its name): the error is
+  ' shown and the plan is not opened.
+  <Fact>
+  Public Sub OpenPlan_XmlCannotBeWritten_ShowsTheErrorAndLeavesTheMap()
+    Dim sWS As String = WorkspaceWithTwoPlans()
+    Dim sXml As String = Path.Combine(Path.GetDirectoryName(sWS), "plans_dxm", "PlanA.xml")
+    File.Delete(sXml)
+    Directory.CreateDirectory(sXml)
+    Dim pApp = NewMapApp()
+    Try
+      Dim pCmd As ICommand = New garnoVan.OpenPlan
+      pCmd.OnCreate(pApp)
+      Using d As New UiDriver
+        d.OnForm(Of garnoVan.frmOpenPlan)(Sub(f) ChoosePlan(f, sWS, "PlanA"))
+        pCmd.OnClick()
+        Assert.Contains("Error in cmdOK_Click", d.Messages.Single())
+      End Using
+      Assert.Equal(0, pApp.MxDocument.FocusMap.LayerCount)
+      Assert.Equal("ArcMap", pApp.Caption)
+    Finally
+      pApp.Shutdown()
+    End Try
+  End Sub
+
 End Class

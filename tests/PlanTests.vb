@@ -143,4 +143,14 @@ Public Class PlanTests
     End Try
   End Sub
 
+  ' The Plans list's cursor, read where no plan is (an empty list): the getter answers with its message.
+  <Fact>
+  Public Sub Plans_ReadWithTheCursorAtTheCount_AnswersWithTheMessage()
+    Using d As New UiDriver
+      Dim pPlans As New garnoVan.Plans
+      Assert.Null(pPlans.PlanName)
+      Assert.Contains("Index out of range.", d.Messages.Last())
+    End Using
+  End Sub
+
 End Class
