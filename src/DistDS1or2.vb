@@ -146,6 +146,7 @@ Public Class DistDS1or2
         End If
 
 
+        If System.Runtime.InteropServices.Marshal.IsComObject(the_crsr) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(the_crsr)
         the_query = New ESRI.ArcGIS.Geodatabase.QueryFilterClass()
         the_query.SubFields = "*"
         the_query.WhereClause = "SA_NAME = '" & Replace(m_frmNew.cbxSA.Text, "'", "''") & "'"

@@ -63,8 +63,8 @@ Imports esriDistWZF
 
     Public ReadOnly Property PropSet() As IPropertySet
         Get
-            ' When m_Idx exceeds Count, a message box is shown and Nothing is returned.
-            If m_Idx > m_nCounter Then
+            ' When m_Idx is at or past Count, a message box is shown and Nothing is returned.
+            If m_Idx >= m_nCounter Then
                 MsgBox("Index out of range. ")
             Else
                 PropSet = CType(m_colPropSet.Item(m_Idx), IPropertySet)
@@ -175,7 +175,7 @@ End Class
 
     Public ReadOnly Property FldName() As String
         Get
-            If m_Idx > m_nCounter Then
+            If m_Idx >= m_nCounter Then
                 MsgBox("Index out of range. ")
             Else
                 FldName = CStr(m_colFldNames.Item(m_Idx))
@@ -185,7 +185,7 @@ End Class
 
     Public ReadOnly Property FldType() As String
         Get
-            If m_Idx > m_nCounter Then
+            If m_Idx >= m_nCounter Then
                 MsgBox("Index out of range. ")
             Else
                 FldType = CStr(m_colFldTypes.Item(m_Idx))
@@ -198,7 +198,7 @@ End Class
     ''' </summary>
     Public ReadOnly Property FldLength() As String
         Get
-            If m_Idx > m_nCounter Then
+            If m_Idx >= m_nCounter Then
                 MsgBox("Index out of range. ")
             Else
                 FldLength = CStr(m_colFldLength.Item(m_Idx))

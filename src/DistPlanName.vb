@@ -207,10 +207,15 @@ Imports esriDistGenDW
             End If
 
         End If
-        ' Both options open the path as a personal geodatabase file.
+        ' Both options open the path as a personal geodatabase file. A path that does not open
+        ' (for example a file that does not exist yet) leaves pWs Nothing.
         pWsFact = New ESRI.ArcGIS.DataSourcesGDB.AccessWorkspaceFactory
 
-        pWs = pWsFact.OpenFromFile(sPWSp, 0)
+        Try
+            pWs = pWsFact.OpenFromFile(sPWSp, 0)
+        Catch
+            pWs = Nothing
+        End Try
 
         If pWs Is Nothing Then
             MsgBox("Error opening plan workspace.", MsgBoxStyle.Information, "Create New Plan")

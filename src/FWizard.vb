@@ -5,7 +5,7 @@ Friend Class FWizard
 		' Wizard1's minimums are in twips. The minimum form height adds 500 twips, so the wizard,
 		' which is 500 twips shorter than the form, still gets its full MinHeight.
 		If VB6.PixelsToTwipsX(Me.Width) < Wizard1.MinWidth Then Me.Width = VB6.TwipsToPixelsX(Wizard1.MinWidth)
-		If VB6.PixelsToTwipsY(Me.Height) < Wizard1.MinHeight Then Me.Height = VB6.TwipsToPixelsY(Wizard1.MinHeight + 500)
+		If VB6.PixelsToTwipsY(Me.Height) < Wizard1.MinHeight + 500 Then Me.Height = VB6.TwipsToPixelsY(Wizard1.MinHeight + 500)
 		
 		With Wizard1
 			.Left = 0

@@ -300,6 +300,7 @@ eh:
 
 
                 m_frmSteps1.cbxSA.Items.Clear()
+                If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
                 pTable = m_pFeatureWorkspace.OpenTable("DX_SA")
                 pCursor = pTable.Search(Nothing, True)
                 pRowVal = pCursor.NextRow
@@ -312,6 +313,7 @@ eh:
                 End While
 
                 pTable = Nothing
+                If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
                 pCursor = Nothing
                 pRowVal = Nothing
 
@@ -355,10 +357,11 @@ eh:
             End If
 
             ' The shared connection, also given to the form, is opened only when it is not already
-            ' open.
-            If m_pCnn.State = ConnectionState.Open Then
+            ' open on the plan database chosen now; one open on an earlier choice is closed first.
+            If m_pCnn.State = ConnectionState.Open And m_pCnn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & m_sPlanWS Then
 
             Else
+                m_pCnn.Close()
                 m_pCnn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & m_sPlanWS
                 m_pCnn.Open()
             End If

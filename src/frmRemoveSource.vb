@@ -13,7 +13,8 @@ Friend Class frmRemoveSource
 	
     Private m_pTable As ITable
     Private m_sWSPath As String
-    Private m_bCancel As Boolean
+    ' True until OK has removed a source, so closing the form any other way reports a cancel.
+    Private m_bCancel As Boolean = True
 	Private m_sFormType As String
     Private m_pFWS As IFeatureWorkspace
     Private m_pWorkspace As IWorkspace
@@ -253,7 +254,6 @@ ExitSub:
     Private Sub frmRemoveSource_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         '----- Clean up and close the form -----
 
-        m_bCancel = True
         m_pWorkspace = Nothing
         m_pTable = Nothing
         m_pFWS = Nothing
@@ -315,6 +315,7 @@ ExitSub:
             m_nNameIDFld = m_pTable.Fields.FindField(m_sNameIDFld)
             m_nNameFld = m_pTable.Fields.FindField(m_sNameFld)
             cbxSource.Items.Clear()
+            If pCursor IsNot Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
             pCursor = m_pTable.Search(Nothing, True)
             pRow = pCursor.NextRow
             Do While pRow IsNot Nothing

@@ -48,7 +48,8 @@ Friend Class frmRepairPlan
                 txtFrom.Text = txtTo.Text
                 txtTo.Text = dTmp
             End If
-            If txtTo.Text = "" Or CInt(txtFrom.Text) < 0 Then
+            If CInt(txtFrom.Text) < 0 Then txtFrom.Text = "0"
+            If txtTo.Text = "" Or CInt(txtTo.Text) < 0 Then
                 txtTo.Text = "0"
             ElseIf CInt(txtTo.Text) > m_iMaxDistricts Then
                 txtTo.Text = CStr(m_iMaxDistricts)

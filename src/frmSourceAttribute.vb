@@ -231,6 +231,7 @@ Friend Class frmSourceAttribute
         UpdateDX_SA(sSAName, txtSADesc.Text, sSAName, cbxSAKeyFld.Text, m_pSourceTable.Fields.Field(m_pSourceTable.FindField(cbxSAKeyFld.Text)).Type, cbxUniverse.Text, cbxOptValueFld.Text, pXML)
         PopulateSAFormProps()
         m_bCancelled = False
+        m_bAddSource = True
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
 
@@ -269,10 +270,6 @@ Friend Class frmSourceAttribute
 
         'If the dialog returned true
         If bAns = True Then
-            ' Set once a selection is confirmed, before checking that it is a table. Nothing in
-            ' this class sets it back to False.
-            m_bAddSource = True
-
             '*******************Get file path of the data selected
             pMxC = New ESRI.ArcGIS.Framework.MouseCursorClass
             pMxC.SetCursor(2)
@@ -798,6 +795,14 @@ lRelease:
                     If Not m_pSourceTable Is Nothing Then
                         'Populate the source attribute field combo boxes
                         PopulateSAFlds()
+                        'Set the source attribute type combo box
+                        If cbxSAType.Items.Count > 0 Then
+                            For i = 0 To cbxSAType.Items.Count
+                                If i > cbxSAType.Items.Count - 1 Then Exit For
+                                If UCase(m_pSAFormProps.SASourceType) = UCase(GetItemString(Me.cbxSAType, i)) Then Exit For
+                            Next i
+                            cbxSAType.SelectedIndex = i
+                        End If
                         'Set the source attribute key field combo box
                         If cbxSAKeyFld.Items.Count > 0 Then
                             For i = 0 To cbxSAKeyFld.Items.Count

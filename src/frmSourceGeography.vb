@@ -285,6 +285,7 @@ ErrorHandler:
         If Not UpdateDX_SG(sSGName, txtSGDesc.Text, sSGName, cbxSGKeyFld.Text, pKeyFld.Type, pKeyFld.Length, cbxUniverse.Text, cbxOptimal.Text, pXML) Then Exit Sub
         PopulateSGFormProps()
         m_bCancelled = False
+        m_bAddSource = True
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
 
@@ -330,7 +331,6 @@ ErrorHandler:
 
         Try
             If bQueryResult = True Then
-                m_bAddSource = True
                 pMouseCursor = New ESRI.ArcGIS.Framework.MouseCursorClass
                 pMouseCursor.SetCursor(2)
                 pEnumGxObject.Reset()
@@ -356,6 +356,8 @@ ErrorHandler:
                     End If
                 ElseIf TypeOf pGxObject.InternalObjectName Is IFeatureDatasetName Then
                     pFeatureDataset = pName.Open
+                    ' A class loaded from an earlier browse must not stand in for this dataset.
+                    m_SGFC = Nothing
                     pEnumDataset = pFeatureDataset.Subsets
                     pDataset = pEnumDataset.Next
 

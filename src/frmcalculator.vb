@@ -7,7 +7,7 @@ Imports ESRI.ArcGIS.Geodatabase
 
 ''' <summary>
 ''' Dialog for defining or editing one user variable. Set EditMode, VarName, VarDef, UserVarXML and
-''' ImageListObj before showing it, because Activated reads them.
+''' ImageListObj before showing it, because showing it reads them.
 ''' </summary>
 Friend Class frmcalculator
 	Inherits System.Windows.Forms.Form
@@ -55,8 +55,8 @@ Friend Class frmcalculator
         ' We need to check if the new variable name already exists.
         If m_pUserVarXML.HasChildNodes Then
             ' The name is upper-cased before the lookup, so the stored name attribute is compared
-            ' in upper case.
-            xmlNodeList = m_pUserVarXML.DocumentElement.GetElementsByTagName("var[@name='" & UCase(txtNewVarName.Text) & "']")
+            ' in upper case. The XPath finds a var element at any depth below the root.
+            xmlNodeList = m_pUserVarXML.DocumentElement.SelectNodes(".//var[@name='" & UCase(txtNewVarName.Text) & "']")
             ' In edit mode a match in the user-variable document is the variable being edited, so
             ' only new names are rejected here. The g_docXML check below runs in both modes.
             If xmlNodeList.Count > 0 And mbEdit = False Then
@@ -66,7 +66,7 @@ Friend Class frmcalculator
                 txtNewVarName.SelectionLength = Len(txtNewVarName.Text)
                 Exit Sub
             Else
-                xmlNodeList = g_docXML.DocumentElement.GetElementsByTagName("var[@name='" & UCase(txtNewVarName.Text) & "']")
+                xmlNodeList = g_docXML.DocumentElement.SelectNodes(".//var[@name='" & UCase(txtNewVarName.Text) & "']")
                 If xmlNodeList.Count > 0 Then
                     MsgBox("A variable with the same name already exists.")
                     txtNewVarName.Focus()
@@ -78,7 +78,7 @@ Friend Class frmcalculator
         Else
             ' When the user-variable document has no child nodes, only g_docXML is searched for a
             ' clash.
-            xmlNodeList = g_docXML.DocumentElement.GetElementsByTagName("var[@name='" & UCase(txtNewVarName.Text) & "']")
+            xmlNodeList = g_docXML.DocumentElement.SelectNodes(".//var[@name='" & UCase(txtNewVarName.Text) & "']")
             If xmlNodeList.Count > 0 Then
                 MsgBox("A variable with the same name already exists.")
                 txtNewVarName.Focus()
@@ -92,8 +92,7 @@ Friend Class frmcalculator
         ' same name.
         SetUserVar(txtNewVarName.Text, txtNewVarLongName.Text, TxtNewFld.Text, txtNewVarDesc.Text, mbEdit)
 
-        ' Hide keeps the instance alive for reuse, and Activated reloads or clears the fields on
-        ' the next show.
+        ' Hide keeps the instance alive for reuse, and the next show reloads or clears the fields.
         Me.Hide()
     End Sub
 
@@ -125,7 +124,12 @@ Friend Class frmcalculator
 		TxtNewFld.Text = ""
 	End Sub
 	
-    Private Sub frmcalculator_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Activated
+    ''' <summary>
+    ''' Runs each time the form is shown (not on every activation, which a closing message box also
+    ''' raises), so the fields are loaded or cleared once per showing.
+    ''' </summary>
+    Private Sub frmcalculator_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.VisibleChanged
+        If Not Me.Visible Then Exit Sub
 
         Dim vNode As Object
         Dim sNodeValue As String
@@ -137,7 +141,7 @@ Friend Class frmcalculator
         If mbEdit Then
             ' The fields are filled only when the variable is found. The definition comes from
             ' VarDef, not from the XML node.
-            xmlNodeList = m_pUserVarXML.DocumentElement.GetElementsByTagName("var[@name='" & UCase(msName) & "']")
+            xmlNodeList = m_pUserVarXML.DocumentElement.SelectNodes(".//var[@name='" & UCase(msName) & "']")
             If xmlNodeList.Count > 0 Then
                 vNode = xmlNodeList.Item(0)
                 sNodeValue = XMLFunctions.GetAttributeValue(vNode, "longname")
@@ -163,7 +167,7 @@ Friend Class frmcalculator
 
 
 
-        ' The tree is rebuilt from g_docXML on every activation.
+        ' The tree is rebuilt from g_docXML on every showing.
         populateTreeView2(tvwCalc, m_imagelist, g_docXML)
 
 
@@ -247,6 +251,8 @@ Friend Class frmcalculator
             End If
         Next
         found = False
+        ' A click on empty space before any node was selected has nothing to add.
+        If tvwCalc.SelectedNode Is Nothing Then Exit Sub
         For Each search_value In pSetColl
             If tvwCalc.SelectedNode.Name = search_value Then
                 found = True
