@@ -334,7 +334,7 @@ ErrorHandler:
         Dim newnode As System.Windows.Forms.TreeNode
 
         currentNode = pDocXML.DocumentElement
-        ilen = currentNode.childNodes.length
+        ilen = currentNode.ChildNodes.Count
 
         n = 0
         currentNode = currentNode.firstChild
@@ -353,9 +353,9 @@ ErrorHandler:
 
                 ivar = currentNode.firstChild
                 nVar = 0
-                ' The loop runs childNodes.length times but only advances ivar while it is not
+                ' The loop runs ChildNodes.Count times but only advances ivar while it is not
                 ' Nothing.
-                While nVar < currentNode.childNodes.length
+                While nVar < currentNode.ChildNodes.Count
                     If Not ivar Is Nothing Then
                         var_att = ivar.getAttribute("name")
                         status = ivar.getAttribute("status")

@@ -126,4 +126,85 @@ Public Class WizardTests
     Assert.Contains("<var name=""POP_DEV""", p.VarSetsXml)
   End Sub
 
+  <Fact>
+  Public Sub PlanNamePage_MissingNewWorkspaceIsRefused_AndConnectionFollowsAChangedWorkspace()
+    Dim sPlanWS As String = NewPlanWorkspace()
+    Dim sOtherWS As String = NewPlanWorkspace("other")
+    AddSourcesByForms(sPlanWS)
+    AddSourcesByForms(sOtherWS)
+    Dim pExt As esriDistGenDx.DxExtension = Nothing
+    Dim cmd As ICommand = NewPlanCommand(sPlanWS, pExt)
+    Dim aSeen As New List(Of String)
+    Using d As New UiDriver
+      OnWizard(d,
+        Sub(w, wz)
+          Dim pCnn As Func(Of Object) = Function() GetType(garnoVan.cWzManager).GetField("m_pCnn", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(wz.WizStepManager)
+          Ctl(Of RadioButton)(w, "optNewPlanWS").Checked = True
+          Ctl(Of TextBox)(w, "txtPlanWorkspace").Text = Path.Combine(Path.GetDirectoryName(sPlanWS), "none.mdb")
+          Ctl(Of TextBox)(w, "txtPlanName").Text = "PlanA"
+          aSeen.Add(If(Record.Exception(Sub() wz.cmdNext.PerformClick()), New Exception("none")).Message)
+          aSeen.Add(wz.CurrentStep.Control.Name)
+          Ctl(Of RadioButton)(w, "optFileSys").Checked = True
+          For Each sWS As String In {sPlanWS, sOtherWS}
+            Ctl(Of TextBox)(w, "txtPlanWorkspace").Text = sWS
+            wz.cmdNext.PerformClick()
+            Ctl(Of ComboBox)(w, "cbxSG").Text = "Tracts"
+            Ctl(Of ComboBox)(w, "cbxSA").Text = "TractPop"
+            wz.cmdNext.PerformClick()
+            aSeen.Add(Path.GetFileName(pCnn().ConnectionString) & " " & pCnn().State.ToString())
+            wz.cmdBack.PerformClick()
+            wz.cmdBack.PerformClick()
+          Next
+          wz.cmdCancel.PerformClick()
+        End Sub)
+      cmd.OnClick()
+      Assert.Equal("Error opening plan workspace.", d.Messages(0).Trim())
+    End Using
+    Assert.Equal({"none", "panelPlanName", "plans.mdb Open", "other.mdb Open"}, aSeen)
+  End Sub
+
+  ' The user-variable calculator: edit mode loads the variable; a new name taken in either variable document is
+  ' refused, and the typed fields survive the message; a click on the tree with no node selected does nothing.
+  <Fact>
+  Public Sub Calculator_EditLoadsVariable_NewNameClashIsRefused_TreeClickWithoutSelection()
+    Dim pSaved As System.Xml.XmlDocument = garnoVan.InitMain.g_docXML
+    garnoVan.InitMain.g_docXML = New System.Xml.XmlDocument
+    garnoVan.InitMain.g_docXML.LoadXml("<vars><set name=""Census"" status=""ON""><var name=""POP"" status=""ON"" optional=""N""/></set></vars>")
+    Dim pUser As New System.Xml.XmlDocument
+    pUser.LoadXml("<vars><set name=""Custom Variables""><var name=""DENS"" longname=""Density"" description=""per unit""/></set></vars>")
+    Dim aSeen As New List(Of String)
+    Try
+      Using d As New UiDriver
+        Dim f As New garnoVan.frmcalculator With {.EditMode = True, .VarName = "DENS", .VarDef = "[POP]/2", .UserVarXML = pUser, .ImageListObj = New ImageList}
+        d.OnForm(Of garnoVan.frmcalculator)(Sub(c) c.BeginInvoke(New Action(
+          Sub()
+            aSeen.Add(String.Join("|", c.txtNewVarName.Text, c.txtNewVarName.ReadOnly, c.TxtNewFld.Text, c.txtNewVarLongName.Text, c.txtNewVarDesc.Text))
+            c.tvwCalc.SelectedNode = Nothing
+            aSeen.Add(If(Record.Exception(Sub() GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c.tvwCalc, {EventArgs.Empty})), New Exception("none")).Message)
+            c.cmdCalcCancel.PerformClick()
+          End Sub)))
+        f.ShowDialog()
+        For Each sName As String In {"dens", "pop"}
+          f = New garnoVan.frmcalculator With {.UserVarXML = pUser, .ImageListObj = New ImageList}
+          d.OnForm(Of garnoVan.frmcalculator)(Sub(c) c.BeginInvoke(New Action(
+            Sub()
+              c.txtNewVarName.Text = sName
+              c.TxtNewFld.Text = "[POP]"
+              c.cmdCalcOK.PerformClick()
+              c.BeginInvoke(New Action(Sub()
+                                         aSeen.Add(c.txtNewVarName.Text & "|" & c.TxtNewFld.Text)
+                                         c.cmdCalcCancel.PerformClick()
+                                       End Sub))
+            End Sub)))
+          f.ShowDialog()
+        Next
+        Assert.Equal({"A variable with the same name already exists.", "A variable with the same name already exists."}, d.Messages.Select(Function(m) m.Trim()))
+      End Using
+    Finally
+      garnoVan.InitMain.g_docXML = pSaved
+    End Try
+    Assert.Equal({"DENS|True|[POP]/2|Density|per unit", "none", "dens|[POP]", "pop|[POP]"}, aSeen)
+    Assert.Equal(1, pUser.SelectNodes("//var").Count)
+  End Sub
+
 End Class
