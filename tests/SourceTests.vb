@@ -98,11 +98,15 @@ Public Class SourceTests
   <Fact>
   Public Sub SourceForms_RefuseEmptyNameAndMissingKeyField_CancelQuietly()
     Dim sPlanWS As String = NewPlanWorkspace()
+    Dim sSource As String = NewSourceGeodatabase()
     Dim f = NewStepsForm(sPlanWS)
     Using d As New UiDriver
-      ' Posted, so the message boxes they raise are answered by the driver's timer.
+      ' Posted, so the message boxes they raise are answered by the driver's timer. A source browsed and then
+      ' cancelled is not an added source.
       d.OnForm(Of garnoVan.frmSourceGeography)(Sub(g) g.BeginInvoke(New Action(
         Sub()
+          GxDialog.PendingPaths.Enqueue(sSource & "\tracts")
+          g.cmdLoadSG.PerformClick()
           g.cmdOK.PerformClick()
           g.cmdCancel.PerformClick()
         End Sub)))
@@ -110,6 +114,8 @@ Public Class SourceTests
         Sub()
           g.txtSATableName.Text = "TractPop"
           g.cmdOK.PerformClick()
+          GxDialog.PendingPaths.Enqueue(sSource & "\tract_pop")
+          g.cmdBrowseSA.PerformClick()
           g.cmdCancel.PerformClick()
         End Sub)))
       f.cmdSG.PerformClick()
@@ -118,6 +124,28 @@ Public Class SourceTests
                    d.Messages.Select(Function(m) m.Trim()))
     End Using
     Assert.Empty(Rows(sPlanWS, "SELECT SG_NAME FROM DX_SG UNION ALL SELECT SA_NAME FROM DX_SA"))
+    Assert.False(f.AddedSource)
+  End Sub
+
+  ' Opened from the catalog application, the form restores the choices saved in the catalog help extension.
+  <Fact>
+  Public Sub SourceAttributeFromCatalog_RestoresSavedSourceType()
+    Dim sPlanWS As String = NewPlanWorkspace()
+    Dim pApp = NewCatalogApp()
+    Dim pProps As New esriDistGenPlan.ISAFormProperties With {.SASourceType = "File Geodatabase Table", .SourceDataSetName = "tract_pop",
+      .SWPropertySet = New ESRI.ArcGIS.esriSystem.PropertySet, .SAKeyFld = "TRACT_ID", .UnivFld = "POP", .OptFld = "POP"}
+    pProps.SWPropertySet.SetProperty("DATABASE", NewSourceGeodatabase())
+    CType(pApp.FindExtensionByName("Generic Gx Districting Help"), esriDistGenGxHelp.DistGxHelp).PlanSAProps = pProps
+    Dim f As New garnoVan.frmSourceAttribute With {.ArcMapCall = False, .App = pApp, .PlanWSPath = sPlanWS}
+    Dim sSeen As String = Nothing
+    Using d As New UiDriver
+      d.OnForm(Of garnoVan.frmSourceAttribute)(Sub(g)
+                                                 sSeen = g.cbxSAType.Text & "|" & g.cbxSAKeyFld.Text
+                                                 g.cmdCancel.PerformClick()
+                                               End Sub)
+      f.ShowDialog()
+    End Using
+    Assert.Equal("File Geodatabase Table|TRACT_ID", sSeen)
   End Sub
 
 End Class
