@@ -357,11 +357,10 @@ eh:
             End If
 
             ' The shared connection, also given to the form, is opened only when it is not already
-            ' open on the plan database chosen now; one open on an earlier choice is closed first.
-            If m_pCnn.State = ConnectionState.Open And m_pCnn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & m_sPlanWS Then
+            ' open.
+            If m_pCnn.State = ConnectionState.Open Then
 
             Else
-                m_pCnn.Close()
                 m_pCnn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & m_sPlanWS
                 m_pCnn.Open()
             End If

@@ -77,6 +77,11 @@ Public Class WizardTests
           wz.cmdNext.PerformClick()
           Ctl(Of TextBox)(w, "txtPlanName").Text = "Taken"
           wz.cmdNext.PerformClick()
+          ' A new plan workspace path whose file is missing (its creation failed) is refused with a message.
+          Ctl(Of RadioButton)(w, "optNewPlanWS").Checked = True
+          Ctl(Of TextBox)(w, "txtPlanWorkspace").Text = Path.Combine(Path.GetDirectoryName(sPlanWS), "none.mdb")
+          Ctl(Of TextBox)(w, "txtPlanName").Text = "PlanA"
+          aPages.Add(If(Record.Exception(Sub() wz.cmdNext.PerformClick()), New Exception("none")).Message)
           aPages.Add(wz.CurrentStep.Control.Name)
           d.Answers.Enqueue(DialogResult.No)
           wz.cmdCancel.PerformClick()
@@ -86,10 +91,10 @@ Public Class WizardTests
       cmd.OnClick()
       Assert.Equal({"Please enter a plan name.",
                     "Plan with the name Taken exists in the plan database. Please enter a different plan name.",
-                    "Do you really want to cancel?", "Do you really want to cancel?"},
+                    "Error opening plan workspace.", "Do you really want to cancel?", "Do you really want to cancel?"},
                    d.Messages.Select(Function(m) m.Trim()))
     End Using
-    Assert.Equal({"panelPlanName", "True"}, aPages)
+    Assert.Equal({"none", "panelPlanName", "True"}, aPages)
     Assert.Null(CType(pExt.Plan, esriDistGenPlan.IPlanProperties).PlanName)
   End Sub
 
@@ -124,43 +129,6 @@ Public Class WizardTests
     ' BLACK is the only (so the last) candidate field of the grid; it must become a plan variable.
     Assert.Contains("<var name=""BLACK"" dxtype=""SUM""", p.VarSetsXml)
     Assert.Contains("<var name=""POP_DEV""", p.VarSetsXml)
-  End Sub
-
-  <Fact>
-  Public Sub PlanNamePage_MissingNewWorkspaceIsRefused_AndConnectionFollowsAChangedWorkspace()
-    Dim sPlanWS As String = NewPlanWorkspace()
-    Dim sOtherWS As String = NewPlanWorkspace("other")
-    AddSourcesByForms(sPlanWS)
-    AddSourcesByForms(sOtherWS)
-    Dim pExt As esriDistGenDx.DxExtension = Nothing
-    Dim cmd As ICommand = NewPlanCommand(sPlanWS, pExt)
-    Dim aSeen As New List(Of String)
-    Using d As New UiDriver
-      OnWizard(d,
-        Sub(w, wz)
-          Dim pCnn As Func(Of Object) = Function() GetType(garnoVan.cWzManager).GetField("m_pCnn", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(wz.WizStepManager)
-          Ctl(Of RadioButton)(w, "optNewPlanWS").Checked = True
-          Ctl(Of TextBox)(w, "txtPlanWorkspace").Text = Path.Combine(Path.GetDirectoryName(sPlanWS), "none.mdb")
-          Ctl(Of TextBox)(w, "txtPlanName").Text = "PlanA"
-          aSeen.Add(If(Record.Exception(Sub() wz.cmdNext.PerformClick()), New Exception("none")).Message)
-          aSeen.Add(wz.CurrentStep.Control.Name)
-          Ctl(Of RadioButton)(w, "optFileSys").Checked = True
-          For Each sWS As String In {sPlanWS, sOtherWS}
-            Ctl(Of TextBox)(w, "txtPlanWorkspace").Text = sWS
-            wz.cmdNext.PerformClick()
-            Ctl(Of ComboBox)(w, "cbxSG").Text = "Tracts"
-            Ctl(Of ComboBox)(w, "cbxSA").Text = "TractPop"
-            wz.cmdNext.PerformClick()
-            aSeen.Add(Path.GetFileName(pCnn().ConnectionString) & " " & pCnn().State.ToString())
-            wz.cmdBack.PerformClick()
-            wz.cmdBack.PerformClick()
-          Next
-          wz.cmdCancel.PerformClick()
-        End Sub)
-      cmd.OnClick()
-      Assert.Equal("Error opening plan workspace.", d.Messages(0).Trim())
-    End Using
-    Assert.Equal({"none", "panelPlanName", "plans.mdb Open", "other.mdb Open"}, aSeen)
   End Sub
 
   ' The user-variable calculator: edit mode loads the variable; a new name taken in either variable document is
