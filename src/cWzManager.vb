@@ -300,6 +300,7 @@ eh:
 
 
                 m_frmSteps1.cbxSA.Items.Clear()
+                If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
                 pTable = m_pFeatureWorkspace.OpenTable("DX_SA")
                 pCursor = pTable.Search(Nothing, True)
                 pRowVal = pCursor.NextRow
@@ -312,6 +313,7 @@ eh:
                 End While
 
                 pTable = Nothing
+                If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
                 pCursor = Nothing
                 pRowVal = Nothing
 

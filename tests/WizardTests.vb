@@ -77,6 +77,11 @@ Public Class WizardTests
           wz.cmdNext.PerformClick()
           Ctl(Of TextBox)(w, "txtPlanName").Text = "Taken"
           wz.cmdNext.PerformClick()
+          ' A new plan workspace path whose file is missing (its creation failed) is refused with a message.
+          Ctl(Of RadioButton)(w, "optNewPlanWS").Checked = True
+          Ctl(Of TextBox)(w, "txtPlanWorkspace").Text = Path.Combine(Path.GetDirectoryName(sPlanWS), "none.mdb")
+          Ctl(Of TextBox)(w, "txtPlanName").Text = "PlanA"
+          aPages.Add(If(Record.Exception(Sub() wz.cmdNext.PerformClick()), New Exception("none")).Message)
           aPages.Add(wz.CurrentStep.Control.Name)
           d.Answers.Enqueue(DialogResult.No)
           wz.cmdCancel.PerformClick()
@@ -86,10 +91,10 @@ Public Class WizardTests
       cmd.OnClick()
       Assert.Equal({"Please enter a plan name.",
                     "Plan with the name Taken exists in the plan database. Please enter a different plan name.",
-                    "Do you really want to cancel?", "Do you really want to cancel?"},
+                    "Error opening plan workspace.", "Do you really want to cancel?", "Do you really want to cancel?"},
                    d.Messages.Select(Function(m) m.Trim()))
     End Using
-    Assert.Equal({"panelPlanName", "True"}, aPages)
+    Assert.Equal({"none", "panelPlanName", "True"}, aPages)
     Assert.Null(CType(pExt.Plan, esriDistGenPlan.IPlanProperties).PlanName)
   End Sub
 
@@ -150,6 +155,50 @@ Public Class WizardTests
     End Using
     Dim p As esriDistGenPlan.IPlanProperties = CType(pExt.Plan, esriDistGenPlan.IPlanProperties)
     Assert.Equal({"PlanA", "600"}, {p.PlanName, CStr(p.IdealPop)})
+  End Sub
+
+  ' The user-variable calculator: edit mode loads the variable; a new name taken in either variable document is
+  ' refused, and the typed fields survive the message; a click on the tree with no node selected does nothing.
+  <Fact>
+  Public Sub Calculator_EditLoadsVariable_NewNameClashIsRefused_TreeClickWithoutSelection()
+    Dim pSaved As System.Xml.XmlDocument = garnoVan.InitMain.g_docXML
+    garnoVan.InitMain.g_docXML = New System.Xml.XmlDocument
+    garnoVan.InitMain.g_docXML.LoadXml("<vars><set name=""Census"" status=""ON""><var name=""POP"" status=""ON"" optional=""N""/></set></vars>")
+    Dim pUser As New System.Xml.XmlDocument
+    pUser.LoadXml("<vars><set name=""Custom Variables""><var name=""DENS"" longname=""Density"" description=""per unit""/></set></vars>")
+    Dim aSeen As New List(Of String)
+    Try
+      Using d As New UiDriver
+        Dim f As New garnoVan.frmcalculator With {.EditMode = True, .VarName = "DENS", .VarDef = "[POP]/2", .UserVarXML = pUser, .ImageListObj = New ImageList}
+        d.OnForm(Of garnoVan.frmcalculator)(Sub(c) c.BeginInvoke(New Action(
+          Sub()
+            aSeen.Add(String.Join("|", c.txtNewVarName.Text, c.txtNewVarName.ReadOnly, c.TxtNewFld.Text, c.txtNewVarLongName.Text, c.txtNewVarDesc.Text))
+            c.tvwCalc.SelectedNode = Nothing
+            aSeen.Add(If(Record.Exception(Sub() GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c.tvwCalc, {EventArgs.Empty})), New Exception("none")).Message)
+            c.cmdCalcCancel.PerformClick()
+          End Sub)))
+        f.ShowDialog()
+        For Each sName As String In {"dens", "pop"}
+          f = New garnoVan.frmcalculator With {.UserVarXML = pUser, .ImageListObj = New ImageList}
+          d.OnForm(Of garnoVan.frmcalculator)(Sub(c) c.BeginInvoke(New Action(
+            Sub()
+              c.txtNewVarName.Text = sName
+              c.TxtNewFld.Text = "[POP]"
+              c.cmdCalcOK.PerformClick()
+              c.BeginInvoke(New Action(Sub()
+                                         aSeen.Add(c.txtNewVarName.Text & "|" & c.TxtNewFld.Text)
+                                         c.cmdCalcCancel.PerformClick()
+                                       End Sub))
+            End Sub)))
+          f.ShowDialog()
+        Next
+        Assert.Equal({"A variable with the same name already exists.", "A variable with the same name already exists."}, d.Messages.Select(Function(m) m.Trim()))
+      End Using
+    Finally
+      garnoVan.InitMain.g_docXML = pSaved
+    End Try
+    Assert.Equal({"DENS|True|[POP]/2|Density|per unit", "none", "dens|[POP]", "pop|[POP]"}, aSeen)
+    Assert.Equal(1, pUser.SelectNodes("//var").Count)
   End Sub
 
 End Class
