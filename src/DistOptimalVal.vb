@@ -77,10 +77,11 @@
                 'add another check to check if the input value is wildly different
                 'than the calc est value...
                 Dim target_est As Double
-                ' Estimated target is the total target value divided by the district count, which
+                ' Estimated target is the total target value (the total population when there is no
+                ' target total, as for the suggestion below) divided by the district count, which
                 ' the previous step required to be positive. For example, 600000 / 6 = 100000, so
                 ' any input above 200000 is rejected. Exactly 200000 passes.
-                target_est = (m_frmNew.planProps.TotalTargetValue / CDbl(m_frmNew.cbxNumDist.Text))
+                target_est = (IIf(m_frmNew.planProps.TotalTargetValue > 0, m_frmNew.planProps.TotalTargetValue, m_frmNew.planProps.TotalPop) / CDbl(m_frmNew.cbxNumDist.Text))
                 If CDbl(m_frmNew.TxtOptiTarget.Text) > (target_est * 2) Then
                     MsgBox("Optimal value is too large. It more than doubles the estimated value.", MsgBoxStyle.Information, "Create New Plan")
                     results = True

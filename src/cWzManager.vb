@@ -788,12 +788,12 @@ CleanExit:
 
         m_ImportPlansXML = New System.Xml.XmlDocument()
 
-        importPlansElement = m_ImportPlansXML.CreateElement(1, "importplans", "")
+        importPlansElement = m_ImportPlansXML.CreateNode(System.Xml.XmlNodeType.Element, "importplans", "")
 
         m_ImportPlansXML.AppendChild(importPlansElement)
         For i = 1 To nNumPlans
 
-            planElement = m_ImportPlansXML.CreateElement(1, "plan", "")
+            planElement = m_ImportPlansXML.CreateNode(System.Xml.XmlNodeType.Element, "plan", "")
             planElement.setAttribute("index", i)
 
             planElement.setAttribute("status", "unchecked")

@@ -155,6 +155,27 @@ Public Class WizardTests
     End Using
     Dim p As esriDistGenPlan.IPlanProperties = CType(pExt.Plan, esriDistGenPlan.IPlanProperties)
     Assert.Equal({"PlanA", "600"}, {p.PlanName, CStr(p.IdealPop)})
+    ' The wizard's target page takes the same target and goes on to the fields page (Cancel, Yes ends it).
+    cmd = NewPlanCommand(sPlanWS, pExt)
+    Dim sPage As String = ""
+    Using d As New UiDriver
+      OnWizard(d,
+        Sub(w, wz)
+          Ctl(Of TextBox)(w, "txtPlanName").Text = "PlanB"
+          wz.cmdNext.PerformClick()
+          Ctl(Of CheckBox)(w, "chxSingleDataSource").CheckState = CheckState.Checked
+          wz.cmdNext.PerformClick()
+          Ctl(Of ComboBox)(w, "cbxNumDist").Text = "2"
+          wz.cmdNext.PerformClick()
+          Ctl(Of TextBox)(w, "TxtOptiTarget").Text = "600"
+          wz.cmdNext.PerformClick()
+          sPage = wz.CurrentStep.Control.Name
+          wz.cmdCancel.PerformClick()
+        End Sub)
+      cmd.OnClick()
+      Assert.DoesNotContain(d.Messages, Function(m) m.Contains("too large"))
+    End Using
+    Assert.Equal("panelFields", sPage)
   End Sub
 
   ' The user-variable calculator: edit mode loads the variable; a new name taken in either variable document is
