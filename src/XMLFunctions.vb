@@ -116,7 +116,7 @@ Friend Module XMLFunctions
         Loop
 
         ' for sets, if any member is on, set is on; else set is off
-        Dim s1 As String
+        Dim sStatus As String
         ' Runs after the vars pass so each set reflects the statuses just written; the children of
         ' a set are assumed to be elements with a status attribute.
         pNL = pXMLDOMDoc.DocumentElement.GetElementsByTagName("set", "")
@@ -132,8 +132,8 @@ Friend Module XMLFunctions
                 j = 0
                 Do While j < vList1.Count
                     aElem = vList1.Item(j)
-                    s1 = aElem.Attributes("status").Value
-                    If s1 = "ON" Then
+                    sStatus = aElem.Attributes("status").Value
+                    If sStatus = "ON" Then
                         bSelected = True
                         Exit Do
                     End If
