@@ -340,7 +340,7 @@ Friend Module XMLFunctions
         Return strSQLPart
     End Function
 
-    Public Function BuildVariablesXML(ByRef pPlanProps As IPlanProperties, ByRef fg As DataGridView, ByRef Array1 As Object, ByRef Array2 As Object) As Xml.XmlDocument
+    Public Function BuildVariablesXML(ByRef pPlanProps As IPlanProperties, ByRef fg As DataGridView, ByRef ArrMapCol As Object, ByRef ArrChartCol As Object) As Xml.XmlDocument
         ' build the planning variables based on the Dx variables in the plan table header
         ' dxtype = SUM by default
         ' fields for SUM:= universe field & objective field(s)
@@ -449,7 +449,7 @@ Friend Module XMLFunctions
         End With
         iStat = InsertVarsNode(docXML, pPropSet, bDoSchema)
 
-        ' Grid rows 1 to Count - 1 are read and row 0 never is; Array1 and Array2 are indexed by
+        ' Grid rows 1 to Count - 1 are read and row 0 never is; ArrMapCol and ArrChartCol are indexed by
         ' the same row number as the grid.
         For i = 1 To iCnt - 1
             ' Sum Variable Extra fields
@@ -459,14 +459,14 @@ Friend Module XMLFunctions
                     sName = fg.Rows(i).Cells(iPos).Value
                 ElseIf iPos = 1 Then
                     'Map column
-                    If Array1(i) = 0 Then
+                    If ArrMapCol(i) = 0 Then
                         bShow = False
                     Else
                         bShow = True
                     End If
                 ElseIf iPos = 2 Then
                     'Chart column
-                    If Array2(i) = 0 Then
+                    If ArrChartCol(i) = 0 Then
                         bChart = False
                     Else
                         bChart = True
