@@ -34,15 +34,15 @@ Module IniFiles
 
     Public Function ReadIniFile(ByVal strSection As String, ByVal strKey As String) As String
         Dim strTemp, strDefault As String
-        Dim strRead As Integer
+        Dim intRead As Integer
 
         ' Values longer than the 255-character buffer come back truncated.
         strTemp = Space$(255)
         strDefault = ""
-        strRead = GetPrivateProfileString(strSection, strKey, _
+        intRead = GetPrivateProfileString(strSection, strKey, _
           strDefault, strTemp, 255, mIniFile)
         ' A return of zero means the key is missing or empty. Both give "".
-        If strRead > 0 Then
+        If intRead > 0 Then
             ' Cuts at the first null, then RTrim removes the padding and any trailing spaces in
             ' the value itself.
             ReadIniFile = RTrim(StripTerminator(strTemp))
