@@ -222,7 +222,7 @@ ErrorHandler:
             ' Field type codes below 4 are the numeric esriFieldType values (SmallInteger,
             ' Integer, Single, Double), so string, date, geometry and OID fields never become
             ' variables.
-            If pDataTable.Fields.Field(i).type < 4 Then
+            If pDataTable.Fields.Field(i).type < esriFieldType.esriFieldTypeString Then
                 ' Perimeter and shape-length fields, the key field, and names ending in "_" or
                 ' "_ID" are skipped. For example, TRACT_ID and POP_ are never added.
                 If UCase(FldName) <> "PERIMETER" And UCase(FldName) <> "SHAPE_LENGTH" And UCase(FldName) <> UCase(sKey) And Right(FldName, 1) <> "_" And UCase(Right(FldName, 3)) <> "_ID" Then
