@@ -223,7 +223,7 @@ eh:
         Dim i As Short
         Dim j As Short
 
-        Dim pfields As Object
+        Dim pUnivFld As Object
         Dim pTable As ITable
         Dim pCursor As ICursor
         Dim pRowVal As IRow
@@ -270,7 +270,7 @@ eh:
 
                     ' A null UNIV_COL marks a geography used with a separate attribute table. A
                     ' populated one marks a single-source geography.
-                    pfields = pRowVal.Value(pRowVal.Fields.FindField("UNIV_COL"))
+                    pUnivFld = pRowVal.Value(pRowVal.Fields.FindField("UNIV_COL"))
                     Dim sSG As String = pRowVal.Value(pRowVal.Fields.FindField("SG_NAME"))
 
                     If Not IsDBNull(sSG) And Len(sSG) > 0 Then
@@ -281,14 +281,14 @@ eh:
 
                             ' For single data source, the universe field should be populated
 
-                            If Not IsDBNull(pfields) Then
+                            If Not IsDBNull(pUnivFld) Then
                                 m_frmSteps1.cbxSG.Items.Add(sSG)
                             End If
                         Else
 
                             ' For multi-data source, the universe field should be empty
 
-                            If IsDBNull(pfields) Then
+                            If IsDBNull(pUnivFld) Then
                                 m_frmSteps1.cbxSG.Items.Add(sSG)
                             End If
                         End If
