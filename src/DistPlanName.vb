@@ -166,8 +166,7 @@ Imports esriDistGenDW
             End If
 
             ' Refuses a workspace in which a plan is already open.
-            Dim IsOpen As Boolean = Utilities.IsPlanOpen(sPWSp)
-            If IsOpen Then
+            If Utilities.IsPlanOpen(sPWSp) Then
                 MsgBox("The application has detected that a plan in the same plan workspace is already open" & vbNewLine & "Either select a different plan workspace or close the other plans before creating a new plan.", MsgBoxStyle.Critical, "Create New Plan")
                 Exit Function
             End If
