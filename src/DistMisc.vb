@@ -411,14 +411,11 @@ End Class
     Private ReadOnly Property IEWzStep_NextStep() As IEWzStep Implements IEWzStep.NextStep
         Get
 
-            Dim pStep As IEWzStep
             Dim pNextStep As New DistDistrictInfo
 
             pNextStep.StepForm = m_frmNew
-            pStep = pNextStep
-            IEWzStep_NextStep = pStep
+            IEWzStep_NextStep = pNextStep
 
-            pStep = Nothing
             pNextStep = Nothing
         End Get
     End Property
@@ -493,14 +490,11 @@ End Class
     Private ReadOnly Property IEWzStep_NextStep() As IEWzStep Implements IEWzStep.NextStep
         Get
 
-            Dim pStep As IEWzStep
             Dim pNextStep As New DistSAType
 
             pNextStep.StepForm = m_frmNew
-            pStep = pNextStep
-            IEWzStep_NextStep = pStep
+            IEWzStep_NextStep = pNextStep
 
-            pStep = Nothing
             pNextStep = Nothing
         End Get
     End Property
@@ -577,14 +571,11 @@ End Class
     Private ReadOnly Property IEWzStep_NextStep() As IEWzStep Implements IEWzStep.NextStep
         Get
 
-            Dim pStep As IEWzStep
             Dim pNextStep As New DistDistrictInfo
 
             pNextStep.StepForm = m_frmNew
-            pStep = pNextStep
-            IEWzStep_NextStep = pStep
+            IEWzStep_NextStep = pNextStep
 
-            pStep = Nothing
             pNextStep = Nothing
         End Get
     End Property

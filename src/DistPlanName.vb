@@ -72,15 +72,12 @@ Imports esriDistGenDW
     Private ReadOnly Property IEWzStep_NextStep() As IEWzStep Implements IEWzStep.NextStep
         Get
 
-            Dim pStep As IEWzStep
             ' Each read builds a new next-step instance that is handed the same shared form.
             Dim pNextStep As New DistDS1or2
 
             pNextStep.StepForm = m_frmNew
-            pStep = pNextStep
-            IEWzStep_NextStep = pStep
+            IEWzStep_NextStep = pNextStep
 
-            pStep = Nothing
             pNextStep = Nothing
         End Get
     End Property
