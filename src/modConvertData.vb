@@ -68,7 +68,7 @@ Module modConvertData
 		Dim pOutFDName As IDatasetName
 		Dim pOutFName As IName
 		Dim pInDataName As IName
-		Dim pInFCName As IFeatureClassName
+		Dim pOutFCName As IFeatureClassName
 		Dim pFields As IFields
 		Dim pFieldChecker As IFieldChecker
 		Dim pOutFields As IFields
@@ -79,7 +79,7 @@ Module modConvertData
 		Dim pNewField As IField
 		Dim iReply As Short
 		Dim i As Integer
-		Dim pInField As IField
+		Dim pShapeField As IField
 		Dim pGeometryDef As IGeometryDef
 		Dim pGeoDefEdit As IGeometryDefEdit
 		Dim pFeatureDataConverter As IFeatureDataConverter
@@ -109,8 +109,8 @@ Module modConvertData
 			Else
 				' The output name is attached to a feature dataset only when sOutFDName is
 				' non-empty. Otherwise the class is created at the workspace root.
-				pInFCName = pOutDSName
-				pInFCName.FeatureDatasetName = pOutFDName
+				pOutFCName = pOutDSName
+				pOutFCName.FeatureDatasetName = pOutFDName
 			End If
 		Else
 			pOutDSName = New TableName
@@ -153,12 +153,12 @@ Module modConvertData
 			'get the shape field from the outfields
 			For i = 0 To pOutFields.FieldCount
 				If pOutFields.Field(i).Type = esriFieldType.esriFieldTypeGeometry Then
-					pInField = pOutFields.Field(i)
+					pShapeField = pOutFields.Field(i)
 					Exit For
 				End If
 			Next
 
-			pGeometryDef = pInField.GeometryDef
+			pGeometryDef = pShapeField.GeometryDef
 			pGeoDefEdit = pGeometryDef
 
 			'make one big grid no matter how big the features
@@ -168,7 +168,7 @@ Module modConvertData
             ' converter.
             pGeoDefEdit.GridSize(0) = DefaultIndexGrid(inData)
 
-            pGeoDefEdit.SpatialReference = pInField.GeometryDef.SpatialReference
+            pGeoDefEdit.SpatialReference = pShapeField.GeometryDef.SpatialReference
 		End If
 
 		'create the dataconverter object
@@ -212,12 +212,12 @@ CleanUp:
 		pOutFields = Nothing
 		pEnumFieldError = Nothing
 		pFieldError = Nothing
-		pInField = Nothing
+		pShapeField = Nothing
 		pGeometryDef = Nothing
 		pGeoDefEdit = Nothing
 		pFeatureDataConverter = Nothing
 		pEnumInvalidObject = Nothing
-		pInFCName = Nothing
+		pOutFCName = Nothing
 		pOldField = Nothing
 		pNewField = Nothing
 		pInvalidObjectInfo = Nothing
@@ -500,7 +500,7 @@ CleanUp:
 		Dim pEnumDSName As IEnumDatasetName
 		Dim pInFName As IName
 		Dim pInData As ITable
-		Dim pInFCName As IFeatureClassName
+		Dim pOutFCName As IFeatureClassName
 		Dim pFields As IFields
 		Dim pFieldChecker As IFieldChecker
 		Dim pOutFields As IFields
@@ -511,7 +511,7 @@ CleanUp:
 		Dim pNewField As IField
 		Dim iReply As Short
 		Dim i As Integer
-		Dim pInField As IField
+		Dim pShapeField As IField
 		Dim pGeometryDef As IGeometryDef
 		Dim pGeoDefEdit As IGeometryDefEdit
 		Dim pFeatureDataConverter As IFeatureDataConverter
@@ -539,8 +539,8 @@ CleanUp:
 			pOutDSName = New FeatureClassName
 			If pOutFDName Is Nothing Then
 			Else
-				pInFCName = pOutDSName
-				pInFCName.FeatureDatasetName = pOutFDName
+				pOutFCName = pOutDSName
+				pOutFCName.FeatureDatasetName = pOutFDName
 			End If
 		Else
 			pOutDSName = New TableName
@@ -611,17 +611,17 @@ CleanUp:
 			'get the shape field from the outfields
 			For i = 0 To pOutFields.FieldCount
 				If pOutFields.Field(i).Type = esriFieldType.esriFieldTypeGeometry Then
-					pInField = pOutFields.Field(i)
+					pShapeField = pOutFields.Field(i)
 					Exit For
 				End If
 			Next
 
-			pGeometryDef = pInField.GeometryDef
+			pGeometryDef = pShapeField.GeometryDef
 			pGeoDefEdit = pGeometryDef
 			pGeoDefEdit.GridCount = 1
             pGeoDefEdit.GridSize(0) = DefaultIndexGrid(pInData)
 
-            pGeoDefEdit.SpatialReference = pInField.GeometryDef.SpatialReference
+            pGeoDefEdit.SpatialReference = pShapeField.GeometryDef.SpatialReference
 		End If
 
 		'create the dataconverter object
@@ -664,13 +664,13 @@ CleanUp:
 		pOutFields = Nothing
 		pEnumFieldError = Nothing
 		pFieldError = Nothing
-		pInField = Nothing
+		pShapeField = Nothing
 		pGeometryDef = Nothing
 		pGeoDefEdit = Nothing
 		pFeatureDataConverter = Nothing
 		pEnumInvalidObject = Nothing
 		pInvalidObjectInfo = Nothing
-		pInFCName = Nothing
+		pOutFCName = Nothing
 		pOldField = Nothing
 		pNewField = Nothing
 	End Function
