@@ -273,20 +273,20 @@ CleanUp:
         Dim pFields As IFields
         Dim pOIDField As IField
         Dim sIDfld As String
-        Dim sPrefix As String
+        Dim sWhere As String
         Dim pFeat As IFeature
         Dim pFeatCursor As IFeatureCursor
         Dim pEnv As IEnvelope
         Dim pQf As IQueryFilter
         Dim vList As ArrayList = New ArrayList
-        Dim lMaxOID As Integer
+        Dim lBatchSize As Integer
         ' dMinExtent starts at a sentinel larger than any expected extent, so the first feature
         ' replaces it.
         Dim dMaxExtent As Double = 0, dMinExtent As Double = 1000000000000, dMeanSize As Double = 1
         Dim lStep As Integer
         Dim lLowerBounds As Integer
         Dim i As Integer
-        Dim pOIDFName As String
+        Dim sOIDFName As String
         Dim iOIDindex As Integer
         Dim sampleSize(0) As Object
         Dim variableArray(3) As Object
@@ -314,12 +314,12 @@ CleanUp:
             pFields = InFC.Fields
 
             'GET OID
-            pOIDFName = InFC.OIDFieldName
-            If pOIDFName = "" Then
+            sOIDFName = InFC.OIDFieldName
+            If sOIDFName = "" Then
                 MsgBox("Dataset does not have an OID field")
             Else
                 'FIELD NAME
-                iOIDindex = pFields.FindField(pOIDFName)
+                iOIDindex = pFields.FindField(sOIDFName)
                 pOIDField = pFields.Field(iOIDindex)
                 sIDfld = pOIDField.Name
 
@@ -331,16 +331,16 @@ CleanUp:
                 'GET EXTENTS
                 For lLowerBounds = 0 To vList.Count - 1 Step 250
                     'ASSEMBLE THE QUERY FILTER
-                    lMaxOID = Min(vList.Count - lLowerBounds, 250)
-                    sPrefix = sIDfld & " IN("
-                    For i = 0 To lMaxOID - 1
-                        sPrefix = sPrefix & CStr(vList(lLowerBounds + i)) & ","
+                    lBatchSize = Min(vList.Count - lLowerBounds, 250)
+                    sWhere = sIDfld & " IN("
+                    For i = 0 To lBatchSize - 1
+                        sWhere = sWhere & CStr(vList(lLowerBounds + i)) & ","
                     Next
                     ' Drops the trailing comma before closing the list.
-                    sPrefix = Mid(sPrefix, 1, Len(sPrefix) - 1) & ")"
+                    sWhere = Mid(sWhere, 1, Len(sWhere) - 1) & ")"
 
                     pQf = New QueryFilter
-                    pQf.WhereClause = sPrefix
+                    pQf.WhereClause = sWhere
 
                     ' This is a recycling cursor, so each feature is read before the next call
                     ' reuses it.
