@@ -430,10 +430,10 @@ Friend Class frmSourceAttribute
         ' The output is always a personal geodatabase at m_sPlanWSPath, so that path must name a
         ' personal geodatabase file.
         eNumOutDataType = convDataType.convDataTypePersonalGDB
-        Dim bSame As Boolean
-        bSame = False
+        Dim bOutFC As Boolean
+        bOutFC = False
         Dim sReturn As String
-        sReturn = ConvertData(m_pSWPropertySet, sSAName, eNumInDataType, pOutPropertySet, sSATablename, "", eNumOutDataType, bSame)
+        sReturn = ConvertData(m_pSWPropertySet, sSAName, eNumInDataType, pOutPropertySet, sSATablename, "", eNumOutDataType, bOutFC)
         ' Only this exact return string counts as success; any other text, or an error, returns
         ' False.
         If sReturn = "Load completed" Then
@@ -456,18 +456,18 @@ End Function
         Dim pTable As ITable
         Dim pCursor As ICursor
         Dim pRowBuffer As IRowBuffer
-        Dim pGxDoc As esriDistGenDx.RegistryObject
+        Dim pRegistry As esriDistGenDx.RegistryObject
         Dim sPath As String 'Personal file path
         Dim sSourcePath As String 'Temp xml file path
         Dim sSourceName As String = "temp.xml"
         sSourcePath = g_AppHome & "\temp\" & sSourceName
         Dim pBlobInStream As IMemoryBlobStream
-        pGxDoc = New esriDistGenDx.RegistryObject
+        pRegistry = New esriDistGenDx.RegistryObject
 
         'Save the XML file permanently
-        If pGxDoc Is Nothing = False Then
+        If pRegistry Is Nothing = False Then
             ' Reads the user's Documents folder from the Explorer Shell Folders registry key.
-            sPath = pGxDoc.RegRead(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders", "Personal", Nothing, Microsoft.Win32.RegistryValueKind.Unknown)
+            sPath = pRegistry.RegRead(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders", "Personal", Nothing, Microsoft.Win32.RegistryValueKind.Unknown)
             If sPath Is Nothing = False Then
                 ' The template temp.xml is copied from the application folder only when none
                 ' exists yet. After that, the save below overwrites the file on every call.
@@ -606,7 +606,7 @@ lRelease:
         'Local declarations
         Dim i As Short
         Dim nEnumInDataType As convDataType
-        Dim m_pFWS As IFeatureWorkspace 'Feature workspace
+        Dim pFWS As IFeatureWorkspace 'Feature workspace
 
         On Error GoTo ErrHandler
         'Populate the type combo box
@@ -698,8 +698,8 @@ lRelease:
                         ' name, so the field lists reflect the table as it is now.
                         m_pSourceWS = ReturnSourceWorkspace(m_pSWPropertySet, nEnumInDataType)
                         If Not m_pSourceWS Is Nothing Then
-                            m_pFWS = m_pSourceWS
-                            m_pSourceTable = m_pFWS.OpenTable(m_sInSAName)
+                            pFWS = m_pSourceWS
+                            m_pSourceTable = pFWS.OpenTable(m_sInSAName)
                         End If
                     End If
                     If Not m_pSourceTable Is Nothing Then
@@ -787,8 +787,8 @@ lRelease:
                     If Not m_pSWPropertySet Is Nothing Then
                         m_pSourceWS = ReturnSourceWorkspace(m_pSWPropertySet, nEnumInDataType)
                         If Not m_pSourceWS Is Nothing Then
-                            m_pFWS = m_pSourceWS
-                            m_pSourceTable = m_pFWS.OpenTable(m_sInSAName)
+                            pFWS = m_pSourceWS
+                            m_pSourceTable = pFWS.OpenTable(m_sInSAName)
                         End If
                     End If
 
@@ -839,7 +839,7 @@ lRelease:
 ' The error path skips the m_nTypeClick increment.
 ErrHandler:
         MsgBox("Error in Form_Activate. Error number: " & Err.Number & " Description: " & Err.Description, MsgBoxStyle.Information, "Activate Form")
-        m_pFWS = Nothing
+        pFWS = Nothing
     End Sub
 
     Private Sub frmSourceAttribute_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
