@@ -402,20 +402,20 @@ ErrorHandler:
                         ' and class C give W\FD\C.
                         sPath = pGxObject.FullName
                     Catch ex As Exception
-                        Dim lyr As ESRI.ArcGIS.Catalog.IGxDataset
-                        lyr = CType(pGxObject, ESRI.ArcGIS.Catalog.IGxDataset)
+                        Dim pGxDataset As ESRI.ArcGIS.Catalog.IGxDataset
+                        pGxDataset = CType(pGxObject, ESRI.ArcGIS.Catalog.IGxDataset)
                         Dim pDS As ESRI.ArcGIS.Geodatabase.IDataset
-                        Dim p1path As String
-                        pDS = lyr.Dataset
-                        p1path = pDS.Workspace.PathName
+                        Dim sParentPath As String
+                        pDS = pGxDataset.Dataset
+                        sParentPath = pDS.Workspace.PathName
                         Dim ftrclass As ESRI.ArcGIS.Geodatabase.IFeatureClass
                         ftrclass = CType(pDS, ESRI.ArcGIS.Geodatabase.IFeatureClass)
                         If Not (ftrclass Is Nothing) Then
                             If Not (ftrclass.FeatureDataset Is Nothing) Then
-                                p1path = System.IO.Path.Combine(p1path, ftrclass.FeatureDataset.Name)
+                                sParentPath = System.IO.Path.Combine(sParentPath, ftrclass.FeatureDataset.Name)
                             End If
                         End If
-                        sPath = System.IO.Path.Combine(p1path, pDS.Name)
+                        sPath = System.IO.Path.Combine(sParentPath, pDS.Name)
                     End Try
                     txtSGData.Text = sPath
                 Else
@@ -563,13 +563,13 @@ CleanUp:
         Dim nCount As Integer = m_SGFC.FeatureCount(Nothing)
 
         If pXML Is Nothing = False Then
-            Dim sFolder As String = g_AppHome & "\temp\temp.xml"
-            Dim c As New esriDistGenDx.RegistryObject()
-            If Not c Is Nothing Then
+            Dim sTemplatePath As String = g_AppHome & "\temp\temp.xml"
+            Dim pRegistry As New esriDistGenDx.RegistryObject()
+            If Not pRegistry Is Nothing Then
                 ' The "Personal" value under Shell Folders is the current user's Documents folder.
                 ' If it cannot be read, sWSPath stays Nothing and the XML is saved relative to
                 ' "\ArcGIS\DX".
-                sWSPath = CStr(c.RegRead(Microsoft.Win32.Registry.CurrentUser, _
+                sWSPath = CStr(pRegistry.RegRead(Microsoft.Win32.Registry.CurrentUser, _
                     "Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders", _
                     "Personal", Nothing, Microsoft.Win32.RegistryValueKind.Unknown))
             End If
@@ -580,7 +580,7 @@ CleanUp:
                 If Not System.IO.File.Exists(sWSPath & _
                     "\ArcGIS\DX\temp.xml") Then
                     System.IO.Directory.CreateDirectory(sWSPath & "\ArcGIS\DX")
-                    FileCopy(sFolder, sWSPath & _
+                    FileCopy(sTemplatePath, sWSPath & _
                     "\ArcGIS\DX\temp.xml")
                 End If
             End If
