@@ -602,7 +602,7 @@ lRelease:
     ''' Handles Load, not Activated, so the type list is filled once per form instance and never
     ''' holds duplicates.
     ''' </summary>
-    Private Sub frmSourceAttribute_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Load
+    Private Sub frmSourceAttribute_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Load
         'Local declarations
         Dim i As Short
         Dim nEnumInDataType As convDataType

@@ -718,7 +718,7 @@ CleanUp:
     ''' restores the saved choices either from the districting help extension (called from the
     ''' wizard) or from the plan properties (called from ArcMap).
     ''' </summary>
-    Private Sub frmSourceGeography_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Load
+    Private Sub frmSourceGeography_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Load
 
 		Dim pDataset As IDataset
 		Dim nCntr As Short
