@@ -1,4 +1,4 @@
-Imports vb6 = ESRI.ArcGIS.Geodatabase.esriFieldType
+Imports ESRI.ArcGIS.Geodatabase
 
 ''' <summary>
 ''' Creates Access personal geodatabase workspaces for plans and adds the auxiliary tables a plan
@@ -43,73 +43,73 @@ Module modDXPlanWorkspace
         ' Each table starts from a new FieldDefs so that no columns carry over from the table
         ' defined before it.
         pFldDefCol = New FieldDefs
-        pFldDefCol.Add("SG_NAME_ID", vb6.esriFieldTypeInteger, 10)
-        pFldDefCol.Add("SG_NAME", vb6.esriFieldTypeString, 25)
-        pFldDefCol.Add("SG_DESC", vb6.esriFieldTypeString, 50)
-        pFldDefCol.Add("SG_TABNAME", vb6.esriFieldTypeString, 25)
-        pFldDefCol.Add("SG_COLNAME", vb6.esriFieldTypeString, 25)
-        pFldDefCol.Add("SG_COLTYPE", vb6.esriFieldTypeSmallInteger, 1)
-        pFldDefCol.Add("SG_COLWIDTH", vb6.esriFieldTypeInteger, 4)
-        pFldDefCol.Add("UNIV_COL", vb6.esriFieldTypeString, 25)
-        pFldDefCol.Add("OPTI_COL", vb6.esriFieldTypeString, 25)
-        pFldDefCol.Add("SUM_UNIV", vb6.esriFieldTypeInteger, 10)
-        pFldDefCol.Add("SUM_OPTI", vb6.esriFieldTypeInteger, 10)
-        pFldDefCol.Add("VARSXML", vb6.esriFieldTypeBlob, 256)
-        pFldDefCol.Add("FEATURES", vb6.esriFieldTypeInteger, 10)
+        pFldDefCol.Add("SG_NAME_ID", esriFieldType.esriFieldTypeInteger, 10)
+        pFldDefCol.Add("SG_NAME", esriFieldType.esriFieldTypeString, 25)
+        pFldDefCol.Add("SG_DESC", esriFieldType.esriFieldTypeString, 50)
+        pFldDefCol.Add("SG_TABNAME", esriFieldType.esriFieldTypeString, 25)
+        pFldDefCol.Add("SG_COLNAME", esriFieldType.esriFieldTypeString, 25)
+        pFldDefCol.Add("SG_COLTYPE", esriFieldType.esriFieldTypeSmallInteger, 1)
+        pFldDefCol.Add("SG_COLWIDTH", esriFieldType.esriFieldTypeInteger, 4)
+        pFldDefCol.Add("UNIV_COL", esriFieldType.esriFieldTypeString, 25)
+        pFldDefCol.Add("OPTI_COL", esriFieldType.esriFieldTypeString, 25)
+        pFldDefCol.Add("SUM_UNIV", esriFieldType.esriFieldTypeInteger, 10)
+        pFldDefCol.Add("SUM_OPTI", esriFieldType.esriFieldTypeInteger, 10)
+        pFldDefCol.Add("VARSXML", esriFieldType.esriFieldTypeBlob, 256)
+        pFldDefCol.Add("FEATURES", esriFieldType.esriFieldTypeInteger, 10)
         Call CreateNewTable("DX_SG", pFWS, pFldDefCol)
 
         pFldDefCol = New FieldDefs
-        pFldDefCol.Add("SA_NAME_ID", vb6.esriFieldTypeInteger, 10)
-        pFldDefCol.Add("SA_NAME", vb6.esriFieldTypeString, 25)
-        pFldDefCol.Add("SA_DESC", vb6.esriFieldTypeString, 50)
-        pFldDefCol.Add("SA_TABNAME", vb6.esriFieldTypeString, 25)
-        pFldDefCol.Add("SA_COLNAME", vb6.esriFieldTypeString, 25)
-        pFldDefCol.Add("SA_COLTYPE", vb6.esriFieldTypeSmallInteger, 1)
-        pFldDefCol.Add("UNIV_COL", vb6.esriFieldTypeString, 25)
-        pFldDefCol.Add("OPTI_COL", vb6.esriFieldTypeString, 25)
-        pFldDefCol.Add("SUM_UNIV", vb6.esriFieldTypeInteger, 10)
-        pFldDefCol.Add("SUM_OPTI", vb6.esriFieldTypeInteger, 10)
-        pFldDefCol.Add("VARSXML", vb6.esriFieldTypeBlob, 256)
+        pFldDefCol.Add("SA_NAME_ID", esriFieldType.esriFieldTypeInteger, 10)
+        pFldDefCol.Add("SA_NAME", esriFieldType.esriFieldTypeString, 25)
+        pFldDefCol.Add("SA_DESC", esriFieldType.esriFieldTypeString, 50)
+        pFldDefCol.Add("SA_TABNAME", esriFieldType.esriFieldTypeString, 25)
+        pFldDefCol.Add("SA_COLNAME", esriFieldType.esriFieldTypeString, 25)
+        pFldDefCol.Add("SA_COLTYPE", esriFieldType.esriFieldTypeSmallInteger, 1)
+        pFldDefCol.Add("UNIV_COL", esriFieldType.esriFieldTypeString, 25)
+        pFldDefCol.Add("OPTI_COL", esriFieldType.esriFieldTypeString, 25)
+        pFldDefCol.Add("SUM_UNIV", esriFieldType.esriFieldTypeInteger, 10)
+        pFldDefCol.Add("SUM_OPTI", esriFieldType.esriFieldTypeInteger, 10)
+        pFldDefCol.Add("VARSXML", esriFieldType.esriFieldTypeBlob, 256)
         Call CreateNewTable("DX_SA", pFWS, pFldDefCol)
 
         pFldDefCol = New FieldDefs
         ' SG_NAME_ID and SA_NAME_ID use the same names and types as the key columns of DX_SG and
         ' DX_SA.
-        pFldDefCol.Add("PLAN_ID", vb6.esriFieldTypeInteger, 10)
-        pFldDefCol.Add("PLAN_NAME", vb6.esriFieldTypeString, 25)
-        pFldDefCol.Add("SG_NAME_ID", vb6.esriFieldTypeInteger, 10)
-        pFldDefCol.Add("SA_NAME_ID", vb6.esriFieldTypeInteger, 10)
-        pFldDefCol.Add("DX_VAR_TAB", vb6.esriFieldTypeString, 25)
-        pFldDefCol.Add("DATE_CREATED", vb6.esriFieldTypeDate, 25)
-        pFldDefCol.Add("PLAN_XML", vb6.esriFieldTypeBlob, 256)
-        pFldDefCol.Add("PLAN_WS_PATH", vb6.esriFieldTypeString, 100)
-        pFldDefCol.Add("NUMBER_DIST", vb6.esriFieldTypeInteger, 10)
+        pFldDefCol.Add("PLAN_ID", esriFieldType.esriFieldTypeInteger, 10)
+        pFldDefCol.Add("PLAN_NAME", esriFieldType.esriFieldTypeString, 25)
+        pFldDefCol.Add("SG_NAME_ID", esriFieldType.esriFieldTypeInteger, 10)
+        pFldDefCol.Add("SA_NAME_ID", esriFieldType.esriFieldTypeInteger, 10)
+        pFldDefCol.Add("DX_VAR_TAB", esriFieldType.esriFieldTypeString, 25)
+        pFldDefCol.Add("DATE_CREATED", esriFieldType.esriFieldTypeDate, 25)
+        pFldDefCol.Add("PLAN_XML", esriFieldType.esriFieldTypeBlob, 256)
+        pFldDefCol.Add("PLAN_WS_PATH", esriFieldType.esriFieldTypeString, 100)
+        pFldDefCol.Add("NUMBER_DIST", esriFieldType.esriFieldTypeInteger, 10)
         Call CreateNewTable("DX_PLAN_DATA", pFWS, pFldDefCol)
 
         pFldDefCol = New FieldDefs
-        pFldDefCol.Add("DIST_ID", vb6.esriFieldTypeInteger, 10)
+        pFldDefCol.Add("DIST_ID", esriFieldType.esriFieldTypeInteger, 10)
         Call CreateNewTable("DX_CurrentDistrict", pFWS, pFldDefCol)
 
         pFldDefCol = New FieldDefs
-        pFldDefCol.Add("DIST_ID", vb6.esriFieldTypeInteger, 10)
-        pFldDefCol.Add("Name", vb6.esriFieldTypeString, 10)
-        pFldDefCol.Add("Description", vb6.esriFieldTypeString, 50)
+        pFldDefCol.Add("DIST_ID", esriFieldType.esriFieldTypeInteger, 10)
+        pFldDefCol.Add("Name", esriFieldType.esriFieldTypeString, 10)
+        pFldDefCol.Add("Description", esriFieldType.esriFieldTypeString, 50)
         Call CreateNewTable("DX_Districts", pFWS, pFldDefCol)
 
         pFldDefCol = New FieldDefs
-        pFldDefCol.Add("PLAN_NUMBER", vb6.esriFieldTypeInteger, 10)
+        pFldDefCol.Add("PLAN_NUMBER", esriFieldType.esriFieldTypeInteger, 10)
         Call CreateNewTable("DX_PLAN_NUMBER", pFWS, pFldDefCol)
         ' Each counter table holds a single integer column and is passed to GetNewIDNumer right
         ' after it is created.
         Call GetNewIDNumer(pFWS, "DX_PLAN_NUMBER", "PLAN_NUMBER")
 
         pFldDefCol = New FieldDefs
-        pFldDefCol.Add("SG_NUMBER", vb6.esriFieldTypeInteger, 10)
+        pFldDefCol.Add("SG_NUMBER", esriFieldType.esriFieldTypeInteger, 10)
         Call CreateNewTable("DX_SG_NUMBER", pFWS, pFldDefCol)
         Call GetNewIDNumer(pFWS, "DX_SG_NUMBER", "SG_NUMBER")
 
         pFldDefCol = New FieldDefs
-        pFldDefCol.Add("SA_NUMBER", vb6.esriFieldTypeInteger, 10)
+        pFldDefCol.Add("SA_NUMBER", esriFieldType.esriFieldTypeInteger, 10)
         Call CreateNewTable("DX_SA_NUMBER", pFWS, pFldDefCol)
         Call GetNewIDNumer(pFWS, "DX_SA_NUMBER", "SA_NUMBER")
 
@@ -131,11 +131,11 @@ Module modDXPlanWorkspace
         Dim pRB As ESRI.ArcGIS.Geodatabase.IRowBuffer
 
         pFldDefCol = New FieldDefs
-        pFldDefCol.Add("MAJOR", vb6.esriFieldTypeSmallInteger, 10)
-        pFldDefCol.Add("MINOR", vb6.esriFieldTypeSmallInteger, 10)
-        pFldDefCol.Add("BUGFIX", vb6.esriFieldTypeSmallInteger, 10)
-        pFldDefCol.Add("DESCRIPTION", vb6.esriFieldTypeString, 96)
-        pFldDefCol.Add("RELEASE", vb6.esriFieldTypeInteger, 10)
+        pFldDefCol.Add("MAJOR", esriFieldType.esriFieldTypeSmallInteger, 10)
+        pFldDefCol.Add("MINOR", esriFieldType.esriFieldTypeSmallInteger, 10)
+        pFldDefCol.Add("BUGFIX", esriFieldType.esriFieldTypeSmallInteger, 10)
+        pFldDefCol.Add("DESCRIPTION", esriFieldType.esriFieldTypeString, 96)
+        pFldDefCol.Add("RELEASE", esriFieldType.esriFieldTypeInteger, 10)
         Call CreateNewTable("DX_RELEASE", pFWS, pFldDefCol)
 
         'setup the fields for the Release Table
