@@ -480,10 +480,10 @@ Public Class PlanFactoryGen
     End Sub
 
     ''' <summary>
-    ''' The parameter shadows the class field of the same name, so the properties passed in are
-    ''' the ones used here.
+    ''' The properties passed in are the ones used here; the class field m_pPlanProperties is
+    ''' not read.
     ''' </summary>
-    Private Sub InitDXPlanTable(ByRef m_pPlanProperties As IPlanProperties)
+    Private Sub InitDXPlanTable(ByRef pPlanProps As IPlanProperties)
         Dim pPlanTable As ITable
         Dim pSGTbl As ITable
         Dim pSGCur As ICursor
@@ -491,8 +491,8 @@ Public Class PlanFactoryGen
         Dim pInsertCur As ICursor
         Dim pSGRow As IRow
 
-        pPlanTable = m_pFWS.OpenTable(m_pPlanProperties.PlanTable)
-        pSGTbl = m_pFWS.OpenTable(m_pPlanProperties.CensusGeogTable)
+        pPlanTable = m_pFWS.OpenTable(pPlanProps.PlanTable)
+        pSGTbl = m_pFWS.OpenTable(pPlanProps.CensusGeogTable)
         pSGCur = pSGTbl.Search(Nothing, True)
         ' Buffered insert cursor. Both cursors are released below so their COM objects go away
         ' without waiting for garbage collection.
@@ -506,7 +506,7 @@ Public Class PlanFactoryGen
         ' Every census geography row gets a plan row, unlocked and unassigned (district 0). An
         ' empty source table leaves the plan table empty.
         Do While Not pSGRow Is Nothing
-            pPlanRowBuf.Value(pPlanRowBuf.Fields.FindField(m_pPlanProperties.SGKeyFld)) = pSGRow.Value(pSGRow.Fields.FindField(m_pPlanProperties.SGKeyFld))
+            pPlanRowBuf.Value(pPlanRowBuf.Fields.FindField(pPlanProps.SGKeyFld)) = pSGRow.Value(pSGRow.Fields.FindField(pPlanProps.SGKeyFld))
             pPlanRowBuf.Value(pPlanRowBuf.Fields.FindField("DIST_ID")) = 0
             pPlanRowBuf.Value(pPlanRowBuf.Fields.FindField("PROP_ID")) = 0
             pPlanRowBuf.Value(pPlanRowBuf.Fields.FindField("LOCK_STATUS")) = "UNLOCKED"
