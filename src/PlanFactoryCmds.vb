@@ -167,15 +167,15 @@ Public Class CCreateNewPlan
   ''' </summary>
   Private Sub ICommand_OnClick() Implements ICommand.OnClick
 
-    Dim pClass As PlanFactoryGen
+    Dim pPlanFactory As PlanFactoryGen
     m_pMxDoc = Me.m_pApp.Document
     m_pMap = Me.m_pMxDoc.FocusMap
-    pClass = New PlanFactoryGen()
-    pClass.CallFromArcMap = True
-    pClass.CurrApp = Me.m_pApp
-    pClass.Map = Me.m_pMap
-    pClass.MxDoc = Me.m_pMxDoc
-    pClass.MakeNewPlan()
+    pPlanFactory = New PlanFactoryGen()
+    pPlanFactory.CallFromArcMap = True
+    pPlanFactory.CurrApp = Me.m_pApp
+    pPlanFactory.Map = Me.m_pMap
+    pPlanFactory.MxDoc = Me.m_pMxDoc
+    pPlanFactory.MakeNewPlan()
 
   End Sub
 
