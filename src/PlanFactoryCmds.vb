@@ -21,7 +21,7 @@ Public Class CCreateNewPlan
 #Region "Class Level Variables"
   Private m_pApp As IApplication
   Private m_pFWS As IFeatureWorkspace
-  Private pWorkspace As IWorkspace
+  Private m_pWorkspace As IWorkspace
   Private m_pMxDoc As IMxDocument
   Private m_pMap As IMap
   Private m_pPlanProperties As esriDistGenPlan.IPlanProperties
@@ -49,7 +49,7 @@ Public Class CCreateNewPlan
 
     m_pApp = Nothing
     m_pFWS = Nothing
-    pWorkspace = Nothing
+    m_pWorkspace = Nothing
     m_pMxDoc = Nothing
     m_pMap = Nothing
     m_pPlanFactoryProps = Nothing
@@ -102,7 +102,7 @@ Public Class CCreateNewPlan
   Private ReadOnly Property ICommand_Enabled() As Boolean Implements ICommand.Enabled
     Get
 
-      Dim m_bEnabled As Boolean = False
+      Dim bEnabled As Boolean = False
 
       If Not (m_pDxExtension Is Nothing) Then
         ' Both casts throw if the extension object does not implement IExtensionConfig and
@@ -114,7 +114,7 @@ Public Class CCreateNewPlan
         End If
       End If
 
-      Return m_bEnabled
+      Return bEnabled
 
     End Get
   End Property
@@ -262,7 +262,7 @@ Public Class CreateDXWorkspace
   Private ReadOnly Property ICommand_Enabled() As Boolean Implements ESRI.ArcGIS.SystemUI.ICommand.Enabled
     Get
 
-      Dim m_bEnabled As Boolean = False
+      Dim bEnabled As Boolean = False
 
       If Not (m_pDxExtension Is Nothing) Then
         If CType(m_pDxExtension, IExtensionConfig).State = esriExtensionState.esriESEnabled Then
@@ -272,7 +272,7 @@ Public Class CreateDXWorkspace
         End If
       End If
 
-      Return m_bEnabled
+      Return bEnabled
 
     End Get
   End Property
