@@ -624,7 +624,7 @@ NormalExit:
         
         ' The estimate falls back to the universe total when there is no target total, as the
         ' suggested target does.
-        Dim DeviationValue As Double = IIf(m_pPlanProperties.TotalTargetValue > 0, m_pPlanProperties.TotalTargetValue, m_pPlanProperties.TotalPop) / CDbl(cbxNumDist.Text)
+        Dim dEstimatedValue As Double = IIf(m_pPlanProperties.TotalTargetValue > 0, m_pPlanProperties.TotalTargetValue, m_pPlanProperties.TotalPop) / CDbl(cbxNumDist.Text)
 
         If (CDbl(txtOptiTarget.Text) <= 0) Then
 			MsgBox("Target value must be a positive non-zero value.", MsgBoxStyle.Information, "Create New Plan")
@@ -637,7 +637,7 @@ NormalExit:
 
         ' The target may be at most twice the per-district estimate, e.g. 100000 over 4 districts
         ' gives 25000, so anything above 50000 is rejected.
-        If CDbl(txtOptiTarget.Text) > (DeviationValue * 2 ) Then
+        If CDbl(txtOptiTarget.Text) > (dEstimatedValue * 2 ) Then
             MsgBox("Optimal value is too large. It more than doubles the estimated value.", MsgBoxStyle.Information, "Create New Plan")
             txtOptiTarget.Focus()
             txtOptiTarget.SelectionStart = 0
