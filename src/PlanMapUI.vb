@@ -246,7 +246,7 @@ Imports ESRI.ArcGIS.Geoprocessor
         Dim pCombinedGeom As IGeometry
         Dim pTopoOp As ITopologicalOperator
         Dim pLayerSpatialref As ISpatialReference
-        Dim pFeurCur As IFeatureCursor
+        Dim pFeatCur As IFeatureCursor
         Dim pFeat As IFeature
         Dim pQFilter As IQueryFilter
         Dim pDisplayTable As IDisplayTable
@@ -290,7 +290,7 @@ Imports ESRI.ArcGIS.Geoprocessor
             pTopoOp = New Polygon
         End If
         pPolygon = pTopoOp
-        If Not pFeurCur Is Nothing AndAlso Marshal.IsComObject(pFeurCur) Then Marshal.FinalReleaseComObject(pFeurCur)
+        If Not pFeatCur Is Nothing AndAlso Marshal.IsComObject(pFeatCur) Then Marshal.FinalReleaseComObject(pFeatCur)
         pPolygonCollection = Nothing
         pLayerGeoDataset = Nothing
         pFeaturelayer = Nothing
@@ -299,7 +299,7 @@ Imports ESRI.ArcGIS.Geoprocessor
         pLayerSpatialref = Nothing
         pDisplayTable = Nothing
         pCombinedGeom = Nothing
-        pFeurCur = Nothing
+        pFeatCur = Nothing
         pQFilter = Nothing
         pFeat = Nothing
         Return pPolygon
