@@ -32,9 +32,9 @@ Friend Class frmRepairPlan
 	End Sub
 	
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOk.Click
-        ' Any failed CInt below jumps to L0, so an empty or non-numeric To box leaves the dialog
+        ' Any failed CInt below jumps to ErrHandler, so an empty or non-numeric To box leaves the dialog
         ' open with m_bOk False.
-        On Error GoTo L0
+        On Error GoTo ErrHandler
         m_bOk = True
         If optRange.Checked Then
             If txtFrom.Text = "" Or Not IsNumeric(txtFrom.Text) Then
@@ -43,10 +43,10 @@ Friend Class frmRepairPlan
             ' The swap runs before the cap so From never exceeds To here; From 9, To 3 becomes 3
             ' to 9.
             If CInt(txtFrom.Text) > CInt(txtTo.Text) Then
-                Dim dTmp As String
-                dTmp = txtFrom.Text
+                Dim sTmp As String
+                sTmp = txtFrom.Text
                 txtFrom.Text = txtTo.Text
-                txtTo.Text = dTmp
+                txtTo.Text = sTmp
             End If
             If CInt(txtFrom.Text) < 0 Then txtFrom.Text = "0"
             If txtTo.Text = "" Or CInt(txtTo.Text) < 0 Then
@@ -58,7 +58,7 @@ Friend Class frmRepairPlan
         End If
         Me.Hide()
         Exit Sub
-L0:
+ErrHandler:
         m_bOk = False
         MsgBox("A problem exists with the parameters." & vbCrLf & "Please make sure that valid district" & vbCrLf & "numbers has been selected.", MsgBoxStyle.Critical, "Error")
         Exit Sub
