@@ -21,7 +21,7 @@ Friend Class frmRemoveSource
     Private m_sNameIDFld As String, m_sNameFld As String
     Private m_nNameIDFld As Integer, m_nNameFld As Integer
     Private m_sSourceTableName As String
-    Private m_sSourceType As String, m_sTitle As String, m_sVarSuffix As String
+    Private m_sSourceType As String, m_sTitle As String, m_sVarPrefix As String
     Private m_sSourceDataNameFld As String
 
     Private m_pDxExtension As esriDistGenDx.IDxExtension
@@ -170,11 +170,11 @@ ExitSub:
                     RemoveObject("TABLE", sSourceDataName, m_pWorkspace)
                 End If
                 ' An empty or null UNIV_COL means the source has no variables table. Otherwise the
-                ' name is the suffix plus the ID, e.g. "DX_VARS_SG_" with ID 7 gives
+                ' name is the prefix plus the ID, e.g. "DX_VARS_SG_" with ID 7 gives
                 ' "DX_VARS_SG_7".
                 oVarTable = pRow.Value(pRow.Fields.FindField("UNIV_COL"))
                 If Not IsDBNull(oVarTable) Then
-                    If Len(CStr(oVarTable)) > 0 Then sAttrTableName = m_sVarSuffix & nID
+                    If Len(CStr(oVarTable)) > 0 Then sAttrTableName = m_sVarPrefix & nID
                 End If
                 If Len(sAttrTableName) > 0 Then RemoveObject("TABLE", sAttrTableName, m_pWorkspace)
                 ' RemoveObject handles its own errors, so this row is deleted even if a dataset
@@ -279,7 +279,7 @@ ExitSub:
             m_sSourceTableName = "DX_SG"
             m_sSourceType = "geography sources"
             m_sTitle = "Remove Source Geography"
-            m_sVarSuffix = "DX_VARS_SG_"
+            m_sVarPrefix = "DX_VARS_SG_"
             m_sSourceDataNameFld = "SG_TABNAME"
         ElseIf m_sFormType = "REMOVESA" Then
             m_sNameIDFld = "SA_NAME_ID"
@@ -287,7 +287,7 @@ ExitSub:
             m_sSourceTableName = "DX_SA"
             m_sSourceType = "attribute sources"
             m_sTitle = "Remove Source Attribute"
-            m_sVarSuffix = "DX_VARS_SA_"
+            m_sVarPrefix = "DX_VARS_SA_"
             m_sSourceDataNameFld = "SA_TABNAME"
         End If
 
