@@ -128,7 +128,7 @@ Friend Class frmcalculator
     ''' Runs each time the form is shown (not on every activation, which a closing message box also
     ''' raises), so the fields are loaded or cleared once per showing.
     ''' </summary>
-    Private Sub frmcalculator_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.VisibleChanged
+    Private Sub frmcalculator_VisibleChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.VisibleChanged
         If Not Me.Visible Then Exit Sub
 
         Dim vNode As Object
