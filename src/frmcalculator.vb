@@ -132,7 +132,6 @@ Friend Class frmcalculator
         If Not Me.Visible Then Exit Sub
 
         Dim vNode As Object
-        Dim sNodeValue As String
         Dim xmlNodeList As System.Xml.XmlNodeList
         Dim sDescription As String
         Dim sLongName As String
@@ -144,10 +143,8 @@ Friend Class frmcalculator
             xmlNodeList = m_pUserVarXML.DocumentElement.SelectNodes(".//var[@name='" & UCase(msName) & "']")
             If xmlNodeList.Count > 0 Then
                 vNode = xmlNodeList.Item(0)
-                sNodeValue = XMLFunctions.GetAttributeValue(vNode, "longname")
-                sLongName = sNodeValue
-                sNodeValue = XMLFunctions.GetAttributeValue(vNode, "description")
-                sDescription = sNodeValue
+                sLongName = XMLFunctions.GetAttributeValue(vNode, "longname")
+                sDescription = XMLFunctions.GetAttributeValue(vNode, "description")
                 txtNewVarName.Text = msName
                 ' The name is locked while editing so the duplicate check and the save both use
                 ' the loaded name.
