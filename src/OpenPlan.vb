@@ -264,7 +264,7 @@ Public Class OpenPlan
         ' Name and path go onto the extension's plan object before its XML is loaded. The starting
         ' current district is 0, named "Unassigned".
         m_pPlanProps = CType(m_pDxExtension.Plan, IPlanProperties)
-        m_pPlan = CType(m_pDxExtension.Plan, IPlan)
+        m_pPlan = m_pDxExtension.Plan
         With m_pPlanProps
             .PlanName = sPlanName
             .PlanWorkspacePath = sPlanWSPath
