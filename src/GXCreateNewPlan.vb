@@ -103,14 +103,14 @@ Imports ESRI.ArcGIS.catalog
         Dim pWorkspace As ESRI.ArcGIS.Geodatabase.IWorkspace
         
         Dim pFact As PlanFactoryGen
-        Dim pCursor As ESRI.ArcGIS.Framework.IMouseCursor
-        Dim pNewPDBObj As GxPlanObject
+        Dim pMouseCursor As ESRI.ArcGIS.Framework.IMouseCursor
+        Dim pNewPlanObj As GxPlanObject
         Dim pContainer As IGxObjectContainer
         Dim pPlanProp As esriDistGenPlan.IPlanProperties
 
         pWorkspaceFactory = New ESRI.ArcGIS.DataSourcesGDB.AccessWorkspaceFactoryClass
-        pCursor = New ESRI.ArcGIS.Framework.MouseCursorClass
-        pCursor.SetCursor(2)
+        pMouseCursor = New ESRI.ArcGIS.Framework.MouseCursorClass
+        pMouseCursor.SetCursor(2)
 
         pApp = m_pApp
         pCat = pApp.Catalog
@@ -149,16 +149,16 @@ Imports ESRI.ArcGIS.catalog
             pPlanProp = pFact.PlanProperties
             ' The node is built from the saved plan's properties, so it appears under the database
             ' without a refresh.
-            pNewPDBObj = New GxPlanObject
-            pNewPDBObj.name = pPlanProp.PlanName
-            pNewPDBObj.PlanGeogName = pPlanProp.PlanGeogTable
-            pNewPDBObj.PlanID = pPlanProp.PlanID
-            pNewPDBObj.PlanWSPath = strWSPath
+            pNewPlanObj = New GxPlanObject
+            pNewPlanObj.name = pPlanProp.PlanName
+            pNewPlanObj.PlanGeogName = pPlanProp.PlanGeogTable
+            pNewPlanObj.PlanID = pPlanProp.PlanID
+            pNewPlanObj.PlanWSPath = strWSPath
 
-            pContainer.AddChild(pNewPDBObj)
+            pContainer.AddChild(pNewPlanObj)
         End If
 
-        pCursor.SetCursor(0)
+        pMouseCursor.SetCursor(0)
 
 ' COM references are released on both the normal and the early-exit path.
 ExitSub:
@@ -168,8 +168,8 @@ ExitSub:
         pSel = Nothing
         pWorkspace = Nothing
         pFact = Nothing
-        pCursor = Nothing
-        pNewPDBObj = Nothing
+        pMouseCursor = Nothing
+        pNewPlanObj = Nothing
         pContainer = Nothing
         pPlanProp = Nothing
         pCat = Nothing
