@@ -124,7 +124,6 @@ Imports System.IO
         Dim pMouseCursor As ESRI.ArcGIS.Framework.IMouseCursor
         Dim pCat As ESRI.ArcGIS.Catalog.IGxCatalog
         Dim sPlanWorkspaceName As String, sDXMFolder As String
-        Dim pDpCatApp As ESRI.ArcGIS.CatalogUI.IGxApplication
 
 
         pApp = m_pApp
@@ -155,8 +154,7 @@ Imports System.IO
         sDXMFolder = GetDXMFolder(sPWPath)
         DestroyNode(pObj, pContainer)
 
-        pDpCatApp = pApp
-        pCat = pDpCatApp.Catalog
+        pCat = pApp.Catalog
         Dim sName As String = Nothing
         Dim sExtension As String = Nothing
 
