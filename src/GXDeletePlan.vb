@@ -113,7 +113,7 @@ Imports esriDistGenDBM
         Dim pApp As ESRI.ArcGIS.CatalogUI.IGxApplication
         Dim pSel As ESRI.ArcGIS.Catalog.IGxSelection
         Dim pObj As ESRI.ArcGIS.Catalog.IGxObject
-        Dim pStr As String
+        Dim sUpperName As String
         Dim lPlanID As Integer
         Dim sPlanName As String
         Dim pContainer As ESRI.ArcGIS.Catalog.IGxObjectContainer
@@ -127,7 +127,7 @@ Imports esriDistGenDBM
         pApp = m_pApp
         pSel = pApp.Selection
         pObj = pSel.Location
-        pStr = UCase(pObj.Name)
+        sUpperName = UCase(pObj.Name)
         pMouseCursor = New ESRI.ArcGIS.Framework.MouseCursorClass
 
         pMouseCursor.SetCursor(2)
@@ -143,7 +143,7 @@ Imports esriDistGenDBM
                 vbInformation, "Delete Plan")
             GoTo ExitSub
         End If
-        lResponse = MsgBox("Do you really want to delete " & pStr & "?", vbYesNo, "Delete Plan ...")
+        lResponse = MsgBox("Do you really want to delete " & sUpperName & "?", vbYesNo, "Delete Plan ...")
         If lResponse = vbNo Then
             GoTo ExitSub
         End If

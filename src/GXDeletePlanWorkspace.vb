@@ -116,7 +116,7 @@ Imports System.IO
         Dim pApp As ESRI.ArcGIS.CatalogUI.IGxApplication
         Dim pSel As ESRI.ArcGIS.Catalog.IGxSelection
         Dim pObj As ESRI.ArcGIS.Catalog.IGxObject
-        Dim pStr As String
+        Dim sUpperName As String
         Dim pContainer As ESRI.ArcGIS.Catalog.IGxObjectContainer
         Dim pDBObj As GxPlanDBObject
         Dim lResponse As Integer
@@ -129,7 +129,7 @@ Imports System.IO
         pApp = m_pApp
         pSel = pApp.Selection
         pObj = pSel.Location
-        pStr = UCase(pObj.Name)
+        sUpperName = UCase(pObj.Name)
         pMouseCursor = New ESRI.ArcGIS.Framework.MouseCursorClass
 
         pMouseCursor.SetCursor(2)
@@ -146,7 +146,7 @@ Imports System.IO
             GoTo ExitSub
         End If
         ' The prompt shows the name upper-cased. Answering No leaves everything untouched.
-        lResponse = MsgBox("Do you really want to delete " & pStr & "?", vbYesNo, "Delete Plan Workspace...")
+        lResponse = MsgBox("Do you really want to delete " & sUpperName & "?", vbYesNo, "Delete Plan Workspace...")
         If lResponse = vbNo Then
             GoTo ExitSub
         End If
