@@ -311,13 +311,10 @@ Public Class GxPlanDBObject
     ' Ability to add or remove data
 
     Private Function IGxObjectContainer_AddChild(ByVal Child As ESRI.ArcGIS.Catalog.IGxObject) As ESRI.ArcGIS.Catalog.IGxObject Implements ESRI.ArcGIS.Catalog.IGxObjectContainer.AddChild
-        Dim pAppRefType As System.Type
-        Dim pAppRef As Object
         Dim pApp As IApplication
         Dim pGxApp As IGxApplication
         ' Cache catalog so that we can call and let the outside world know what's going on.
-        pAppRef = CreateObject("esriFramework.AppRef")
-        pApp = pAppRef
+        pApp = CreateObject("esriFramework.AppRef")
         pGxApp = pApp
         If m_pCatalog Is Nothing Then
             m_pCatalog = pGxApp.Catalog
