@@ -338,11 +338,9 @@ Public Class GxPlanDBObject
 
         ' Don't forget that since we are adding ourselves as the parent to the child object
         '   it must also be notified that it has been "attached" to its parent
-        Dim pGxObj As IGxObject
-        pGxObj = Child
         ' Attaching makes this object the child's Parent, which is exactly what GXOpenPlan's
         ' Enabled check looks for.
-        pGxObj.Attach(Me, m_pCatalog)
+        Child.Attach(Me, m_pCatalog)
 
 
         ' notifiy anyone listenting that we have a new baby - I mean, add a child
@@ -353,7 +351,6 @@ Public Class GxPlanDBObject
         IGxObjectContainer_AddChild = Child
         pApp = Nothing
         pGxApp = Nothing
-        pGxObj = Nothing
     End Function
 
 
