@@ -123,7 +123,7 @@ Public Class GxPlanDBObject
     End Property
 #End Region
 
-#Region "lumber Properties"
+#Region "Name and Parent Properties"
     '   Setter to set the current object's name
     Public WriteOnly Property name() As String
         Set(ByVal value As String)
