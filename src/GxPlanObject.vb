@@ -83,10 +83,9 @@ Public Class GxPlanObject
 
     Private ReadOnly Property InternalObjectName() As IName Implements IGxObject.InternalObjectName
         Get
-            Dim lNull As Integer = 0
             ' Type 0 asks for the plan geography feature class. Any other value gives a dataset
             ' name with an empty name.
-            InternalObjectName = ReturnDSName(lNull)
+            InternalObjectName = ReturnDSName(0)
         End Get
     End Property
 
