@@ -226,7 +226,7 @@ Public Class GXOpenPlan
             ' down once the empty document is saved, so only the .mxd file remains.
             pMxDoc = New MxDocument
             pApp = pMxDoc.Parent
-            pApp.SaveDocument((sMxdFile))
+            pApp.SaveDocument(sMxdFile)
             pMxDoc = Nothing
             pApp.Shutdown()
             pApp = Nothing
