@@ -177,9 +177,9 @@ Partial Friend Class frmSourceGeography
 		
 		On Error GoTo ErrorHandler
 		
-		' A CheckState of 1 is Checked. Setting CheckState from code, as the Load handler does,
+		' Setting CheckState from code, as the Load handler does,
 		' also runs this handler.
-		If chxSingleDataSource.CheckState = 1 Then
+		If chxSingleDataSource.CheckState = System.Windows.Forms.CheckState.Checked Then
 			m_bSingleDataSource = True
 			Frame3.Enabled = True
 			cbxUniverse.Enabled = True
